@@ -442,6 +442,8 @@ Partial Public Class mFrmSK2551
             .ShowDialog()
 
             'それぞれのio終了処理
+            ' Mono ignores Close on a disabled form, so the host is enabled first.
+            Me.Enabled = True
             Me.Close()
         End With
     End Sub

@@ -1,0 +1,124 @@
+Imports System.Threading
+Imports SK2551
+
+''' <summary>
+''' Starts the program as its Sub Main does, on an ini and a store of the test's own, and runs the
+''' test's steps on the range dialog once it is up. Module state is laid anew before each start,
+''' as a new process would have it.
+''' </summary>
+Friend Class ProgramHost
+
+    Public Shared ReadOnly Folder As String = Application.StartupPath
+    Public Shared ReadOnly IniFile As String = Path.Combine(Folder, "INI", "初期設定.xml")
+    Public Shared ReadOnly LayoutFile As String = Path.Combine(Folder, "INI", "SK2551_ﾙｰﾃｨﾝｸﾞ別売上構成表.xml")
+
+    ''' <summary>Writes the ini the program reads, naming the given store file.</summary>
+    Public Shared Sub WriteIni(ByVal strStore As String, Optional ByVal edit As Action(Of clsCommDB.Xml初期設定Data) = Nothing)
+        Dim ini As New clsCommDB.Xml初期設定Data With {
+            .Xml店舗 = "7", .Xml名称 = "試験店", .Xml端末 = "3", .Xml端末名称 = "試験端末", .Xml担当者 = "00042",
+            .Xmlオラクル = strStore, .XmlCSV_WRITE_PATH = Path.GetTempPath(), .XmlPDF_PATH = Path.GetTempPath(),
+            .XmlLOG_PATH = Path.Combine(Path.GetTempPath(), "sk2551log"), .XmlLOG = "1", .XmlSuperPassWord = "1234"}
+        If edit IsNot Nothing Then edit(ini)
+        Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
+        Using sw As New StreamWriter(IniFile, False)
+            Dim ser As New Xml.Serialization.XmlSerializer(GetType(clsCommDB.Xml初期設定Data))
+            ser.Serialize(sw, ini)
+        End Using
+    End Sub
+
+    ''' <summary>The ini as the program left it.</summary>
+    Public Shared Function ReadIni() As clsCommDB.Xml初期設定Data
+        Using sr As New StreamReader(IniFile)
+            Return CType(New Xml.Serialization.XmlSerializer(GetType(clsCommDB.Xml初期設定Data)).Deserialize(sr), clsCommDB.Xml初期設定Data)
+        End Using
+    End Function
+
+    Private Shared Sub ResetProgram()
+        gobjCommDB = New clsCommDB.mclsCommDB
+        gobjTenpo = New clsTENPO.mclsTENPO
+        gobjBumon = New clsBUMON.mclsBUMON
+        gobjSystm = New clsSYSTM.mclsSYSTM
+        gobjTanto = New clsTANTO.mclsTANTO
+        gobjPassWord = New cls共通.mFrmPassWord
+        gFrmMs_Get = New frmMASTER_GET.mfrmMASTER_GET
+        gFrm集計明細 = New Frm集計明細.mFrm集計明細
+        gFrmプリント範囲 = New Frmプリント範囲.mFrmプリント範囲
+        gdtbMain = New DataTable
+        gdtbTotal = New DataTable
+        ReDim gudtCommandData(5)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the program until it ends; steps run on the range dialog once it has shown (after its
+    ''' ShownGo and Disp_New_Go), then F1 終了 ends the program unless the steps did. The command
+    ''' line the program reads is the test runner's own.
+    ''' </summary>
+    Public Shared Sub Run(ByVal steps As Action(Of Frmプリント範囲.mFrmプリント範囲))
+        ResetProgram()
+        Dim dlg As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
+        Dim failure As Exception = Nothing
+        AddHandler dlg.Shown, Sub(s, e) dlg.BeginInvoke(New MethodInvoker(
+            Sub()
+                Try
+                    steps(dlg)
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                If Not dlg.IsDisposed AndAlso dlg.Visible Then PressKey(dlg, Keys.F1)
+            End Sub))
+        Dim thr As New Thread(
+            Sub()
+                Try
+                    Application.Run(New mFrmSK2551())
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        thr.SetApartmentState(ApartmentState.STA)
+        thr.Start()
+        Assert.True(thr.Join(120000), "the program did not end")
+        If failure IsNot Nothing Then Throw New Exception("in the program: " & failure.Message, failure)
+    End Sub
+
+    ''' <summary>A key pressed on a form, through its own key handling.</summary>
+    Public Shared Sub PressKey(ByVal frm As Form, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+            .Invoke(frm, New Object() {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>
+    ''' Runs act on the next form that appears and fits match (a message box, a save dialog, a
+    ''' preview), from a timer of the UI thread, so it can answer a modal form.
+    ''' </summary>
+    Public Shared Sub WhenShown(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each frm As Form In Application.OpenForms
+                    If frm.Visible AndAlso match(frm) Then
+                        tmr.Stop()
+                        tmr.Dispose()
+                        act(frm)
+                        Exit For
+                    End If
+                Next
+            End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>Every control below a form, depth first.</summary>
+    Public Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        For Each ctl As Control In parent.Controls
+            Yield ctl
+            For Each child As Control In AllControls(ctl)
+                Yield child
+            Next
+        Next
+    End Function
+
+    ''' <summary>The texts the form shows a user, in its labels and buttons.</summary>
+    Public Shared Function ShownTexts(ByVal parent As Control) As List(Of String)
+        Return AllControls(parent).Where(Function(c) c.Visible AndAlso (TypeOf c Is Label OrElse TypeOf c Is ButtonBase)).Select(Function(c) c.Text.Trim()).ToList()
+    End Function
+
+End Class
