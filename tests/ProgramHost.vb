@@ -106,6 +106,15 @@ Friend Class ProgramHost
         tmr.Start()
     End Sub
 
+    ''' <summary>Closes the next message box and hands its text to seen.</summary>
+    Public Shared Sub WhenMessage(ByVal seen As Action(Of String))
+        WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                  Sub(f)
+                      seen(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                      f.Close()
+                  End Sub)
+    End Sub
+
     ''' <summary>Every control below a form, depth first.</summary>
     Public Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         For Each ctl As Control In parent.Controls

@@ -1,0 +1,94 @@
+Imports SK2551
+
+''' <summary>Data retrieval (Fncデータ取得実行) through the aggregation stand-in, reached from ＣＳＶ.</summary>
+Public Class AggregationTests
+
+    ''' <summary>Sales 2026/11/21 to 2026/12/20, stock on 2026/12/10; records outside both.</summary>
+    Private Shared Function SampleStore() As TestStore
+        Dim store As New TestStore(20)
+        store.Add("BUNRI_MST", "BUNRI", 1, "NM", "衣料")
+        store.Add("BUNRI_MST", "BUNRI", 2, "NM", "雑貨")
+        store.Add("BUNRI_MST", "BUNRI", 9, "NM", "その他")
+        store.Add("BUMON_MST", "BUMON", 101, "BUNRI", 1, "NM", "シャツ")
+        store.Add("BUMON_MST", "BUMON", 102, "BUNRI", 1, "NM", "パンツ")
+        store.Add("BUMON_MST", "BUMON", 201, "BUNRI", 2, "NM", "バッグ")
+        store.Sale(20261125, 1, 1, 1, 101, 65, 10000, 4000, 500, 10500)
+        store.Sale(20261201, 2, 1, 1, 101, 60, 6000, 2000, 0, 6000)
+        store.Sale(20261210, 1, 1, 1, 102, 50, 3000, 1000, 200, 3200)
+        store.Sale(20261215, 1, 1, 2, 201, 65, 8000, 3000, 0, 8000)
+        store.Sale(20261205, 1, 1, 9, 99, 98, 1000, 1000, 0, 1000)
+        store.Sale(20261212, 1, 2, 3, 301, 12, 5000, 2000, 0, 5000)
+        store.Sale(20261120, 1, 1, 1, 101, 65, 99999, 0, 0, 99999)
+        store.Stock(20261210, 1, 1, 1, 101, 65, 20000)
+        store.Stock(20261210, 1, 1, 2, 201, 65, 7000)
+        store.Stock(20261130, 1, 1, 1, 101, 65, 55555)
+        Return store
+    End Function
+
+    ''' <summary>Enters the periods and presses ＣＳＶ, cancelling its save dialog.</summary>
+    Private Shared Sub RetrieveThroughCsv(ByVal dlg As Frmプリント範囲.mFrmプリント範囲, ByVal strFrom As String, ByVal strTo As String)
+        dlg.txt年月日２From.Text = strFrom
+        dlg.txt年月日２To.Text = strTo
+        dlg.txt日付From.Text = "2026/12/10"
+        ProgramHost.WhenShown(Function(f) f.Text.EndsWith("ＣＳＶ書出し"), Sub(f) f.Close())
+        ProgramHost.PressKey(dlg, Keys.F8)
+    End Sub
+
+    Private Shared Function MainRow(ByVal intDbnri As Integer, ByVal intBunri As Integer, ByVal intBumon As Integer) As DataRow
+        Dim drw As DataRow = gdtbMain.Rows.Find(New Object() {intDbnri, intBunri, intBumon})
+        Assert.NotNull(drw)
+        Return drw
+    End Function
+
+    <Fact>
+    Public Sub RetrievalBuildsDepartmentsSubtotalsAndTotal()
+        ProgramHost.WriteIni(SampleStore().Save())
+        ProgramHost.Run(Sub(dlg) RetrieveThroughCsv(dlg, "2026/11/21", "2026/12/20"))
+
+        Dim keys As List(Of String) = gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) $"{r("DBNRI")}-{r("BUNRI")}-{r("BUMON")}").ToList()
+        Assert.Equal({"1-1-101", "1-1-102", "1-1-99999", "1-2-201", "1-2-99999", "1-9-99999", "1-99999-99999", "2-3-301"}, keys)
+        Dim shirt As DataRow = MainRow(1, 1, 101)
+        Assert.Equal("シャツ", shirt("NAME"))
+        Assert.Equal({16000D, 10000D, 6000D, 0D}, {shirt("URKEI0"), shirt("URKEI1"), shirt("URKEI2"), shirt("URKEI9")})
+        Assert.Equal({6000D, -500D, 16500D, 20000D, 20000D}, {shirt("SORI0"), shirt("LOSS0"), shirt("UKEI0"), shirt("ZAIK0"), shirt("ZAIK1")})
+        Assert.Equal(3000D, MainRow(1, 1, 102)("URKEI9"))
+        Assert.Equal({"衣料", 19000D, 20000D}, {MainRow(1, 1, 99999)("NAME"), MainRow(1, 1, 99999)("URKEI0"), MainRow(1, 1, 99999)("ZAIK0")})
+        Assert.Equal({1000D, 1000D}, {MainRow(1, 9, 99999)("URKEI0"), MainRow(1, 9, 99999)("URKEI8")})
+        Dim ttl As DataRow = MainRow(1, 99999, 99999)
+        Assert.Equal({"TTL", 28000D, 27000D, 18000D}, {ttl("NAME"), ttl("URKEI0"), ttl("ZAIK0"), ttl("URKEI1")})
+        Assert.Equal(5000D, MainRow(2, 3, 301)("URKEI3"))
+    End Sub
+
+    <Fact>
+    Public Sub PeriodWithoutSalesGivesMessage15()
+        ProgramHost.WriteIni(SampleStore().Save())
+        Dim strMsg As String = ""
+        ProgramHost.Run(
+            Sub(dlg)
+                ProgramHost.WhenMessage(Sub(s) strMsg = s)
+                RetrieveThroughCsv(dlg, "2020/01/01", "2020/01/31")
+            End Sub)
+        Assert.Equal("該当データなし", strMsg)
+        Assert.Equal(0, gdtbMain.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CancelInAggregationStopsTheOutput()
+        ProgramHost.WriteIni(SampleStore().Save())
+        Dim blnDialog As Boolean = False
+        ProgramHost.Run(
+            Sub(dlg)
+                AddHandler gFrm集計明細.Shown, Sub(s, e) ProgramHost.AllControls(gFrm集計明細).OfType(Of Button).First(Function(b) b.Text = "中止").PerformClick()
+                ProgramHost.WhenShown(Function(f) f.Text.EndsWith("ＣＳＶ書出し"), Sub(f)
+                                                                                      blnDialog = True
+                                                                                      f.Close()
+                                                                                  End Sub)
+                dlg.txt日付From.Text = "2026/12/10"
+                ProgramHost.PressKey(dlg, Keys.F8)
+            End Sub)
+        Assert.True(gFrm集計明細 Is Nothing OrElse gFrm集計明細.gblnCancel)
+        Assert.False(blnDialog)
+        Assert.Equal(0, gdtbMain.Rows.Count)
+    End Sub
+
+End Class
