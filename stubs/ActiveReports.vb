@@ -203,9 +203,15 @@ Namespace DataDynamics.ActiveReports
 
         Protected Overrides Sub OnPrintPage(ByVal e As System.Drawing.Printing.PrintPageEventArgs)
             MyBase.OnPrintPage(e)
-            ' PageBounds is in hundredths of an inch, the printer graphics' unit.
+            ' Drawn through a bitmap: Mono's printer graphics mishandle the scaled text and lines.
+            ' PageBounds is in hundredths of an inch; Mono leaves it portrait on a landscape page.
+            Dim sz As New SizeF(Math.Max(e.PageBounds.Width, e.PageBounds.Height), Math.Min(e.PageBounds.Width, e.PageBounds.Height))
             e.Graphics.PageUnit = GraphicsUnit.Display
-            PageDrawing.Draw(e.Graphics, mdoc.Pages(mintNext), New RectangleF(0, 0, e.PageBounds.Width, e.PageBounds.Height))
+            Dim pg As Page = mdoc.Pages(mintNext)
+            Dim sngScale As Single = Math.Min(sz.Width / (pg.PaperWidth * 100), sz.Height / (pg.PaperHeight * 100))
+            Using bmp As Bitmap = PageDrawing.ToBitmap(pg, 200)
+                e.Graphics.DrawImage(bmp, New RectangleF(0, 0, pg.PaperWidth * 100 * sngScale, pg.PaperHeight * 100 * sngScale))
+            End Using
             mintNext += 1
             e.HasMorePages = mintNext <= mintLast
         End Sub
@@ -493,6 +499,17 @@ Namespace DataDynamics.ActiveReports
             Next
             g.Restore(state)
         End Sub
+
+        ''' <summary>The whole paper of pg drawn on a new bitmap at intDpi.</summary>
+        Public Shared Function ToBitmap(ByVal pg As Page, ByVal intDpi As Integer) As Bitmap
+            Dim bmp As New Bitmap(CInt(pg.PaperWidth * intDpi), CInt(pg.PaperHeight * intDpi))
+            bmp.SetResolution(intDpi, intDpi)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                Draw(g, pg, New RectangleF(0, 0, bmp.Width, bmp.Height))
+            End Using
+            Return bmp
+        End Function
 
         Private Shared Function WorldFont(ByVal fonts As Dictionary(Of String, Font), ByVal f As Font) As Font
             Dim strKey As String = f.Name & "|" & f.SizeInPoints & "|" & CInt(f.Style)

@@ -26,12 +26,7 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                     Dim pdfPage As PdfPage = pdf.AddPage()
                     pdfPage.Width = XUnit.FromInch(pg.PaperWidth)
                     pdfPage.Height = XUnit.FromInch(pg.PaperHeight)
-                    Using bmp As New Bitmap(CInt(pg.PaperWidth * cDpi), CInt(pg.PaperHeight * cDpi))
-                        bmp.SetResolution(cDpi, cDpi)
-                        Using g As Graphics = Graphics.FromImage(bmp)
-                            g.Clear(Color.White)
-                            PageDrawing.Draw(g, pg, New RectangleF(0, 0, bmp.Width, bmp.Height))
-                        End Using
+                    Using bmp As Bitmap = PageDrawing.ToBitmap(pg, cDpi)
                         Using ms As New System.IO.MemoryStream
                             bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
                             ms.Position = 0

@@ -30,8 +30,13 @@ Namespace DataDynamics.ActiveReports.Toolbar
         Inherits System.Collections.ObjectModel.Collection(Of Button)
         Friend Event Changed As EventHandler
 
+        ''' <summary>Inserts at index; past the end it appends.</summary>
+        Public Shadows Sub Insert(ByVal index As Integer, ByVal item As Button)
+            MyBase.Insert(Math.Max(0, Math.Min(index, Count)), item)
+        End Sub
+
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Button)
-            MyBase.InsertItem(Math.Max(0, Math.Min(index, Count)), item)
+            MyBase.InsertItem(index, item)
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
         Protected Overrides Sub RemoveItem(ByVal index As Integer)
