@@ -8,6 +8,13 @@ if ! command -v cupsd >/dev/null || [ ! -e /usr/lib/cups/backend/cups-pdf ]; the
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq cups cups-pdf >/dev/null
 fi
+# cups-pdf's Ghostscript call without page auto-rotation: it turns some landscape pages of
+# image-only output sideways.
+conf=/etc/cups/cups-pdf.conf
+if [ -e "$conf" ] && ! grep -q "^GSCall .*AutoRotatePages=/None" "$conf"; then
+    sed -i '/^GSCall /d' "$conf"
+    echo 'GSCall %s -q -dCompatibilityLevel=%s -dNOPAUSE -dBATCH -dSAFER -sDEVICE=pdfwrite -sOutputFile="%s" -dAutoRotatePages=/None -dAutoFilterColorImages=false -dColorImageFilter=/FlateEncode -dPDFSETTINGS=/prepress -c -f %s' >> "$conf"
+fi
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then
     cupsd
     for i in $(seq 1 50); do
