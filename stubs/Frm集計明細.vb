@@ -128,7 +128,7 @@ Namespace Frm集計明細
             If dtbRecord Is Nothing Then Exit Sub
             For Each drw As DataRow In dtbRecord.Rows
                 If Not fncKeep(drw) Then Continue For
-                Dim strKey As String = String.Join(",", intGroups.Select(Function(k) fncNum(drw, mdicGroup(k)).ToString("D13")))
+                Dim strKey As String = String.Join(",", intGroups.Select(Function(k) CLng(fncNum(drw, mdicGroup(k))).ToString("D13")))
                 Dim drwOut As DataRow = Nothing
                 If Not dicRow.TryGetValue(strKey, drwOut) Then
                     drwOut = dtbOut.NewRow

@@ -25,11 +25,11 @@ Public Class AggregationTests
         Return store
     End Function
 
-    ''' <summary>Enters the periods and presses ＣＳＶ, cancelling its save dialog.</summary>
-    Private Shared Sub RetrieveThroughCsv(ByVal dlg As Frmプリント範囲.mFrmプリント範囲, ByVal strFrom As String, ByVal strTo As String)
+    ''' <summary>Enters the sales period and stock date and presses ＣＳＶ, cancelling its save dialog.</summary>
+    Private Shared Sub RetrieveThroughCsv(ByVal dlg As Frmプリント範囲.mFrmプリント範囲, ByVal strFrom As String, ByVal strTo As String, ByVal strStock As String)
         dlg.txt年月日２From.Text = strFrom
         dlg.txt年月日２To.Text = strTo
-        dlg.txt日付From.Text = "2026/12/10"
+        dlg.txt日付From.Text = strStock
         ProgramHost.WhenShown(Function(f) f.Text.EndsWith("ＣＳＶ書出し"), Sub(f) f.Close())
         ProgramHost.PressKey(dlg, Keys.F8)
     End Sub
@@ -43,7 +43,7 @@ Public Class AggregationTests
     <Fact>
     Public Sub RetrievalBuildsDepartmentsSubtotalsAndTotal()
         ProgramHost.WriteIni(SampleStore().Save())
-        ProgramHost.Run(Sub(dlg) RetrieveThroughCsv(dlg, "2026/11/21", "2026/12/20"))
+        ProgramHost.Run(Sub(dlg) RetrieveThroughCsv(dlg, "2026/11/21", "2026/12/20", "2026/12/10"))
 
         Dim keys As List(Of String) = gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) $"{r("DBNRI")}-{r("BUNRI")}-{r("BUMON")}").ToList()
         Assert.Equal({"1-1-101", "1-1-102", "1-1-99999", "1-2-201", "1-2-99999", "1-9-99999", "1-99999-99999", "2-3-301"}, keys)
@@ -66,7 +66,7 @@ Public Class AggregationTests
         ProgramHost.Run(
             Sub(dlg)
                 ProgramHost.WhenMessage(Sub(s) strMsg = s)
-                RetrieveThroughCsv(dlg, "2020/01/01", "2020/01/31")
+                RetrieveThroughCsv(dlg, "2020/01/01", "2020/01/31", "2020/01/31")
             End Sub)
         Assert.Equal("該当データなし", strMsg)
         Assert.Equal(0, gdtbMain.Rows.Count)

@@ -1,6 +1,9 @@
 Imports System.Threading
 Imports SK2551
 
+' The program is one per process, as its module state is: tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program as its Sub Main does, on an ini and a store of the test's own, and runs the
 ''' test's steps on the range dialog once it is up. Module state is laid anew before each start,
