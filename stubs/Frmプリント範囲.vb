@@ -143,6 +143,8 @@ Namespace Frmプリント範囲
         Private mlstFree(23) As CheckedListBox
         Private mrbn(3)() As RadioButton
 
+        ''' <summary>The store master each free-selection item lists.</summary>
+        Private Shared ReadOnly mdicFreeTable As New Dictionary(Of Integer, String) From {{1, "TENPO"}, {6, "BUMON"}, {7, "SIIRE"}, {8, "MAKER"}, {19, "KISETU"}}
         ''' <summary>The number Got raises for the free-selection list of items 1, 6, 7, 8 and 19.</summary>
         Private Shared ReadOnly mdicListNo As New Dictionary(Of Integer, Integer) From {{1, 5}, {6, 102}, {7, 107}, {8, 108}, {19, 105}}
         ''' <summary>Entry boxes raise 200 + 2n - 1 (From) and 200 + 2n (To) for item n.</summary>
@@ -257,6 +259,7 @@ Namespace Frmプリント範囲
                 mlstFree(i).TabIndex = udt.mintIndex * 2
                 If mdicListNo.ContainsKey(i) Then mlstFree(i).Tag = mdicListNo(i)
                 AddHandler mlstFree(i).Enter, AddressOf subTxt_Enter
+                AddHandler mlstFree(i).ItemCheck, AddressOf subFree_ItemCheck
                 Me.Controls.Add(mlstFree(i))
             End If
         End Sub
@@ -312,9 +315,12 @@ Namespace Frmプリント範囲
             Dim intNo As Integer = CInt(CType(sender, Control).Tag)
             If TypeOf sender Is TextBox Then RaiseEvent Frmプリント範囲_TxtIn(intNo)
             RaiseEvent Frmプリント範囲_Got(intNo)
+            Dim i As Integer = Array.IndexOf(mlstFree, sender)
+            If (i = 7 OrElse i = 8) AndAlso mlstFree(i).Items.Count = 0 Then subFree_Fill_Own(i)
         End Sub
 
         Private Sub subTxt_Leave(ByVal sender As Object, ByVal e As EventArgs)
+            subTxt_Check(CType(sender, NnsTextBox.NnsTextBox))
             RaiseEvent Frmプリント範囲_Lost(CInt(CType(sender, Control).Tag))
         End Sub
 
@@ -364,14 +370,98 @@ Namespace Frmプリント範囲
             End If
         End Sub
 
+        ''' <summary>Fills the store list from the store's master; ticks go to gFrm店舗選択.</summary>
         Public Sub Sub店舗自由選択()
+            Dim intCd() As Integer = fncFree_Fill(1)
+            gFrm店舗選択.mudtTENPO_SET = intCd.Select(Function(c) New 店舗選択.TENPO_SET With {.intCd = c}).ToArray()
+            gFrm店舗選択.mintTenpo_Max = intCd.Length
         End Sub
 
+        ''' <summary>Fills the department list; ticks go to gFrm部門選択.</summary>
         Public Sub Sub部門自由選択()
+            Dim intCd() As Integer = fncFree_Fill(6)
+            gFrm部門選択.mudtBUMON_SET = intCd.Select(Function(c) New 部門選択.BUMON_SET With {.intCd = c}).ToArray()
+            gFrm部門選択.mintBumon_Max = intCd.Length
         End Sub
 
+        ''' <summary>Fills the season list; ticks go to gFrm季節選択.</summary>
         Public Sub Sub季節自由選択()
+            Dim intCd() As Integer = fncFree_Fill(19)
+            gFrm季節選択.mudtKISETU_SET = intCd.Select(Function(c) New SEL_SET With {.intCd = c}).ToArray()
+            gFrm季節選択.mintKisetu_Max = intCd.Length
         End Sub
+
+        ''' <summary>Suppliers (7) and makers (8) have no caller of their own: their lists fill on first entry.</summary>
+        Private Sub subFree_Fill_Own(ByVal i As Integer)
+            Dim udtSel() As SEL_SET = fncFree_Fill(i).Select(Function(c) New SEL_SET With {.intCd = c}).ToArray()
+            If i = 7 Then
+                gFrm仕入選択.mudtSiire_SET = udtSel
+                gFrm仕入選択.mintSiire_Max = udtSel.Length
+            Else
+                gFrmメーカー選択.mudtmaker_SET = udtSel
+                gFrmメーカー選択.mintmaker_Max = udtSel.Length
+            End If
+        End Sub
+
+        ''' <summary>Lists item i's master ("code name") in its free-selection list; returns the codes.</summary>
+        Private Function fncFree_Fill(ByVal i As Integer) As Integer()
+            Dim strTable As String = mdicFreeTable(i)
+            Dim lst As CheckedListBox = mlstFree(i)
+            Dim intCd As New List(Of Integer)
+            Dim dtb As DataTable = clsCommDB.OracleStore.Table(mcnnMate, strTable & "_MST")
+            lst.Items.Clear()
+            If dtb IsNot Nothing Then
+                For Each drw As DataRow In dtb.Rows
+                    intCd.Add(CInt(drw(strTable)))
+                    lst.Items.Add(CStr(drw(strTable)) & " " & CStr(drw("NM")))
+                Next
+            End If
+            Return intCd.ToArray()
+        End Function
+
+        ''' <summary>A tick in a free-selection list sets that entry's flag in its holder.</summary>
+        Private Sub subFree_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs)
+            Dim blnOn As Boolean = e.NewValue = CheckState.Checked
+            Select Case Array.IndexOf(mlstFree, sender)
+                Case 1 : gFrm店舗選択.mudtTENPO_SET(e.Index).blnTSEL = blnOn
+                Case 6 : gFrm部門選択.mudtBUMON_SET(e.Index).blnBSEL = blnOn
+                Case 7 : gFrm仕入選択.mudtSiire_SET(e.Index).blnSEL = blnOn
+                Case 8 : gFrmメーカー選択.mudtmaker_SET(e.Index).blnSEL = blnOn
+                Case 19 : gFrm季節選択.mudtKISETU_SET(e.Index).blnSEL = blnOn
+            End Select
+        End Sub
+
+        ''' <summary>
+        ''' Checks item i's entry: digits only, a real date (or the all-zero / all-nine range ends)
+        ''' in a date box, From not above To. A bad entry sets mblnERR_On, shows the item's guide and
+        ''' keeps the focus; a good one clears mblnERR_On.
+        ''' </summary>
+        Private Sub subTxt_Check(ByVal txt As NnsTextBox.NnsTextBox)
+            Dim i As Integer = Math.Max(Array.IndexOf(mtxtFrom, txt), Array.IndexOf(mtxtTo, txt))
+            If i = 16 Then Exit Sub
+            Dim udt As 項目 = gudt項目Data(i)
+            Dim blnDate As Boolean = udt.mintNoteFlag = 2
+            Dim blnOK As Boolean = fncValue(txt.Text, blnDate) >= 0
+            If blnOK AndAlso mtxtTo(i).Visible Then
+                Dim decFrom As Decimal = fncValue(mtxtFrom(i).Text, blnDate)
+                Dim decTo As Decimal = fncValue(mtxtTo(i).Text, blnDate)
+                blnOK = decFrom < 0 OrElse decTo < 0 OrElse decFrom <= decTo
+            End If
+            mblnERR_On = Not blnOK
+            If blnOK Then Exit Sub
+            CntFP.mcntFPstrMsg = udt.mstrMemo1.Trim
+            CntFP.cntsubFP_Disp(5)
+            If Me.IsHandleCreated Then Me.BeginInvoke(New MethodInvoker(Sub() txt.Focus()))
+        End Sub
+
+        ''' <summary>An entry as a number (a date as yyyyMMdd); -1 when it is not one.</summary>
+        Private Shared Function fncValue(ByVal strText As String, ByVal blnDate As Boolean) As Decimal
+            Dim strDigits As String = If(blnDate, strText.Replace("/", ""), strText)
+            If strDigits = "" OrElse Not strDigits.All(Function(c) c >= "0"c AndAlso c <= "9"c) OrElse strDigits.Length > 18 Then Return -1
+            If blnDate AndAlso strDigits.Trim("0"c) <> "" AndAlso strDigits.Trim("9"c) <> "" AndAlso
+               Not Date.TryParseExact(strText, "yyyy/MM/dd", Nothing, Globalization.DateTimeStyles.None, Nothing) Then Return -1
+            Return CDec(strDigits)
+        End Function
 
     End Class
 

@@ -3,28 +3,6 @@ Imports SK2551
 ''' <summary>Data retrieval (Fncデータ取得実行) through the aggregation stand-in, reached from ＣＳＶ.</summary>
 Public Class AggregationTests
 
-    ''' <summary>Sales 2026/11/21 to 2026/12/20, stock on 2026/12/10; records outside both.</summary>
-    Private Shared Function SampleStore() As TestStore
-        Dim store As New TestStore(20)
-        store.Add("BUNRI_MST", "BUNRI", 1, "NM", "衣料")
-        store.Add("BUNRI_MST", "BUNRI", 2, "NM", "雑貨")
-        store.Add("BUNRI_MST", "BUNRI", 9, "NM", "その他")
-        store.Add("BUMON_MST", "BUMON", 101, "BUNRI", 1, "NM", "シャツ")
-        store.Add("BUMON_MST", "BUMON", 102, "BUNRI", 1, "NM", "パンツ")
-        store.Add("BUMON_MST", "BUMON", 201, "BUNRI", 2, "NM", "バッグ")
-        store.Sale(20261125, 1, 1, 1, 101, 65, 10000, 4000, 500, 10500)
-        store.Sale(20261201, 2, 1, 1, 101, 60, 6000, 2000, 0, 6000)
-        store.Sale(20261210, 1, 1, 1, 102, 50, 3000, 1000, 200, 3200)
-        store.Sale(20261215, 1, 1, 2, 201, 65, 8000, 3000, 0, 8000)
-        store.Sale(20261205, 1, 1, 9, 99, 98, 1000, 1000, 0, 1000)
-        store.Sale(20261212, 1, 2, 3, 301, 12, 5000, 2000, 0, 5000)
-        store.Sale(20261120, 1, 1, 1, 101, 65, 99999, 0, 0, 99999)
-        store.Stock(20261210, 1, 1, 1, 101, 65, 20000)
-        store.Stock(20261210, 1, 1, 2, 201, 65, 7000)
-        store.Stock(20261130, 1, 1, 1, 101, 65, 55555)
-        Return store
-    End Function
-
     ''' <summary>Enters the sales period and stock date and presses ＣＳＶ, cancelling its save dialog.</summary>
     Private Shared Sub RetrieveThroughCsv(ByVal dlg As Frmプリント範囲.mFrmプリント範囲, ByVal strFrom As String, ByVal strTo As String, ByVal strStock As String)
         dlg.txt年月日２From.Text = strFrom
@@ -42,7 +20,7 @@ Public Class AggregationTests
 
     <Fact>
     Public Sub RetrievalBuildsDepartmentsSubtotalsAndTotal()
-        ProgramHost.WriteIni(SampleStore().Save())
+        ProgramHost.WriteIni(TestStore.Sample().Save())
         ProgramHost.Run(Sub(dlg) RetrieveThroughCsv(dlg, "2026/11/21", "2026/12/20", "2026/12/10"))
 
         Dim keys As List(Of String) = gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) $"{r("DBNRI")}-{r("BUNRI")}-{r("BUMON")}").ToList()
@@ -61,7 +39,7 @@ Public Class AggregationTests
 
     <Fact>
     Public Sub PeriodWithoutSalesGivesMessage15()
-        ProgramHost.WriteIni(SampleStore().Save())
+        ProgramHost.WriteIni(TestStore.Sample().Save())
         Dim strMsg As String = ""
         ProgramHost.Run(
             Sub(dlg)
@@ -74,7 +52,7 @@ Public Class AggregationTests
 
     <Fact>
     Public Sub CancelInAggregationStopsTheOutput()
-        ProgramHost.WriteIni(SampleStore().Save())
+        ProgramHost.WriteIni(TestStore.Sample().Save())
         Dim blnDialog As Boolean = False
         ProgramHost.Run(
             Sub(dlg)

@@ -15,13 +15,18 @@ Friend Class ProgramHost
     Public Shared ReadOnly IniFile As String = Path.Combine(Folder, "INI", "初期設定.xml")
     Public Shared ReadOnly LayoutFile As String = Path.Combine(Folder, "INI", "SK2551_ﾙｰﾃｨﾝｸﾞ別売上構成表.xml")
 
-    ''' <summary>Writes the ini the program reads, naming the given store file.</summary>
+    Public Shared ReadOnly LogFolder As String = Path.Combine(Path.GetTempPath(), "sk2551log")
+
+    ''' <summary>Writes the ini the program reads, naming the given store file, in a program folder
+    ''' that holds no screen definition and no log yet.</summary>
     Public Shared Sub WriteIni(ByVal strStore As String, Optional ByVal edit As Action(Of clsCommDB.Xml初期設定Data) = Nothing)
         Dim ini As New clsCommDB.Xml初期設定Data With {
             .Xml店舗 = "7", .Xml名称 = "試験店", .Xml端末 = "3", .Xml端末名称 = "試験端末", .Xml担当者 = "00042",
             .Xmlオラクル = strStore, .XmlCSV_WRITE_PATH = Path.GetTempPath(), .XmlPDF_PATH = Path.GetTempPath(),
-            .XmlLOG_PATH = Path.Combine(Path.GetTempPath(), "sk2551log"), .XmlLOG = "1", .XmlSuperPassWord = "1234"}
+            .XmlLOG_PATH = LogFolder, .XmlLOG = "1", .XmlSuperPassWord = "1234"}
         If edit IsNot Nothing Then edit(ini)
+        File.Delete(LayoutFile)
+        If Directory.Exists(LogFolder) Then Directory.Delete(LogFolder, True)
         Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
         Using sw As New StreamWriter(IniFile, False)
             Dim ser As New Xml.Serialization.XmlSerializer(GetType(clsCommDB.Xml初期設定Data))
@@ -83,8 +88,8 @@ Friend Class ProgramHost
         If failure IsNot Nothing Then Throw New Exception("in the program: " & failure.Message, failure)
     End Sub
 
-    ''' <summary>A key pressed on a form, through its own key handling.</summary>
-    Public Shared Sub PressKey(ByVal frm As Form, ByVal key As Keys)
+    ''' <summary>A key pressed on a form or control, through its own key handling.</summary>
+    Public Shared Sub PressKey(ByVal frm As Control, ByVal key As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
             .Invoke(frm, New Object() {New KeyEventArgs(key)})
     End Sub
@@ -117,6 +122,28 @@ Friend Class ProgramHost
                       f.Close()
                   End Sub)
     End Sub
+
+    ''' <summary>Answers the next save dialog with a file name, or cancels it when strFile is Nothing.</summary>
+    Public Shared Sub WhenSaveDialog(ByVal strFile As String)
+        WhenShown(Function(f) f.GetType().Name = "DialogForm",
+                  Sub(f)
+                      Dim buttons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
+                      If strFile Is Nothing Then
+                          buttons.First(Function(b) b.Text = "Cancel").PerformClick()
+                      Else
+                          AllControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
+                          buttons.First(Function(b) b.Text = "Save").PerformClick()
+                      End If
+                  End Sub)
+    End Sub
+
+    ''' <summary>Every text the key panel's message area takes from now on.</summary>
+    Public Shared Function PanelMessages(ByVal dlg As Frmプリント範囲.mFrmプリント範囲) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim lbl As Label = dlg.CntFP.Controls.OfType(Of Label).First()
+        AddHandler lbl.TextChanged, Sub() seen.Add(lbl.Text)
+        Return seen
+    End Function
 
     ''' <summary>Every control below a form, depth first.</summary>
     Public Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)

@@ -6,7 +6,6 @@ Public Class StartTests
     <Fact>
     Public Sub StartShowsHeaderAndPeriodAndKeepsTheScreenDefinition()
         ProgramHost.WriteIni(New TestStore(20).Save())
-        File.Delete(ProgramHost.LayoutFile)
         Dim today As Date = Date.Today
         Dim periodEnd As Date = New Date(today.Year, today.Month, 20)
         If today.Day > 20 Then periodEnd = periodEnd.AddMonths(1)

@@ -12,6 +12,35 @@ Friend Class TestStore
         Next
     End Sub
 
+    ''' <summary>Masters and records worked out by hand in the tests: sales 2026/11/21 to 2026/12/20, stock on 2026/12/10; records outside both.</summary>
+    Public Shared Function Sample() As TestStore
+        Dim store As New TestStore(20)
+        store.Add("BUNRI_MST", "BUNRI", 1, "NM", "衣料")
+        store.Add("BUNRI_MST", "BUNRI", 2, "NM", "雑貨")
+        store.Add("BUNRI_MST", "BUNRI", 9, "NM", "その他")
+        store.Add("BUMON_MST", "BUMON", 101, "BUNRI", 1, "NM", "シャツ")
+        store.Add("BUMON_MST", "BUMON", 102, "BUNRI", 1, "NM", "パンツ")
+        store.Add("BUMON_MST", "BUMON", 201, "BUNRI", 2, "NM", "バッグ")
+        store.Sale(20261125, 1, 1, 1, 101, 65, 10000, 4000, 500, 10500)
+        store.Sale(20261201, 2, 1, 1, 101, 60, 6000, 2000, 0, 6000)
+        store.Sale(20261210, 1, 1, 1, 102, 50, 3000, 1000, 200, 3200)
+        store.Sale(20261215, 1, 1, 2, 201, 65, 8000, 3000, 0, 8000)
+        store.Sale(20261205, 1, 1, 9, 99, 98, 1000, 1000, 0, 1000)
+        store.Sale(20261212, 1, 2, 3, 301, 12, 5000, 2000, 0, 5000)
+        store.Sale(20261120, 1, 1, 1, 101, 65, 99999, 0, 0, 99999)
+        store.Stock(20261210, 1, 1, 1, 101, 65, 20000)
+        store.Stock(20261210, 1, 1, 2, 201, 65, 7000)
+        store.Stock(20261130, 1, 1, 1, 101, 65, 55555)
+        Return store
+    End Function
+
+    ''' <summary>Enters the sample's sales period and stock date in the range dialog.</summary>
+    Public Shared Sub EnterSamplePeriods(ByVal dlg As Frmプリント範囲.mFrmプリント範囲)
+        dlg.txt年月日２From.Text = "2026/11/21"
+        dlg.txt年月日２To.Text = "2026/12/20"
+        dlg.txt日付From.Text = "2026/12/10"
+    End Sub
+
     ''' <summary>One row: column name, value, column name, value...</summary>
     Public Sub Add(ByVal strTable As String, ParamArray pairs() As Object)
         If Not Data.Tables.Contains(strTable) Then Data.Tables.Add(strTable)
