@@ -140,6 +140,8 @@ Namespace Frmプリント範囲
         ' Item n's boxes, label and list, index 1 to 23 as in gudt項目Data.
         Private mtxtFrom(23), mtxtTo(23) As NnsTextBox.NnsTextBox
         Private mlblItem(23) As Label
+        ''' <summary>The box whose bad entry set mblnERR_On.</summary>
+        Private mtxtErr As NnsTextBox.NnsTextBox
         Private mlstFree(23) As CheckedListBox
         Private mrbn(3)() As RadioButton
 
@@ -434,7 +436,7 @@ Namespace Frmプリント範囲
         ''' <summary>
         ''' Checks item i's entry: digits only, a real date (or the all-zero / all-nine range ends)
         ''' in a date box, From not above To. A bad entry sets mblnERR_On, shows the item's guide and
-        ''' keeps the focus; a good one clears mblnERR_On.
+        ''' keeps the focus; mending that entry clears mblnERR_On.
         ''' </summary>
         Private Sub subTxt_Check(ByVal txt As NnsTextBox.NnsTextBox)
             Dim i As Integer = Math.Max(Array.IndexOf(mtxtFrom, txt), Array.IndexOf(mtxtTo, txt))
@@ -447,8 +449,12 @@ Namespace Frmプリント範囲
                 Dim decTo As Decimal = fncValue(mtxtTo(i).Text, blnDate)
                 blnOK = decFrom < 0 OrElse decTo < 0 OrElse decFrom <= decTo
             End If
-            mblnERR_On = Not blnOK
-            If blnOK Then Exit Sub
+            If blnOK Then
+                If txt Is mtxtErr Then mblnERR_On = False
+                Exit Sub
+            End If
+            mblnERR_On = True
+            mtxtErr = txt
             CntFP.mcntFPstrMsg = udt.mstrMemo1.Trim
             CntFP.cntsubFP_Disp(5)
             If Me.IsHandleCreated Then Me.BeginInvoke(New MethodInvoker(Sub() txt.Focus()))
