@@ -70,6 +70,8 @@ Namespace Frm集計明細
         Private Shared ReadOnly mdicGroup As New Dictionary(Of Integer, String) From {
             {4, "DBNRI"}, {5, "BUNRI"}, {6, "BUMON"}, {30, "HINKUBN"}}
 
+        ''' <summary>The free lists in force, by the filter they replace.</summary>
+        Private mdicFree As Dictionary(Of Integer, Integer())
         Private mlblMsg As New Label
         Private WithEvents mbtnCancel As New Button
 
@@ -112,6 +114,12 @@ Namespace Frm集計明細
             For Each strCol As String In {"URIALL_URKEI", "URIALL_SORI", "URIALL_UNEBIK", "URIALL_UKEI", "TOT1_UKEI"}
                 dtbOut.Columns.Add(strCol, GetType(Decimal)).DefaultValue = 0D
             Next
+            mdicFree = New Dictionary(Of Integer, Integer())
+            If mblnTenpoFree Then mdicFree(3) = mudtTENPO_SET
+            If mblnBumonFree Then mdicFree(6) = mudtBUMON_SET
+            If mblnSiireFree Then mdicFree(7) = mudtSIIRE_SET
+            If mblnMakerFree Then mdicFree(8) = mudtMAKER_SET
+            If mblnKisetuFree Then mdicFree(29) = mudtKISETU_SET
             Dim dicRow As New SortedDictionary(Of String, DataRow)(StringComparer.Ordinal)
             subSum(clsCommDB.OracleStore.Table(gcnnMate, "URIAGE"), intGroups, dtbOut, dicRow,
                    {"URKEI", "SORI", "UNEBIK", "UKEI"}, {"URIALL_URKEI", "URIALL_SORI", "URIALL_UNEBIK", "URIALL_UKEI"})
@@ -146,14 +154,10 @@ Namespace Frm集計明細
         ''' <summary>True when a record passes every filter the program set. A free list replaces
         ''' the range of its column; an empty free list restricts nothing.</summary>
         Private Function fncKeep(ByVal drw As DataRow) As Boolean
-            Dim dicFree As New Dictionary(Of Integer, Integer()) From {
-                {3, If(mblnTenpoFree, mudtTENPO_SET, Nothing)}, {6, If(mblnBumonFree, mudtBUMON_SET, Nothing)},
-                {7, If(mblnSiireFree, mudtSIIRE_SET, Nothing)}, {8, If(mblnMakerFree, mudtMAKER_SET, Nothing)},
-                {29, If(mblnKisetuFree, mudtKISETU_SET, Nothing)}}
             For Each kv As KeyValuePair(Of Integer, String) In mdicWhere
                 Dim decValue As Decimal = fncNum(drw, kv.Value)
-                If dicFree.ContainsKey(kv.Key) AndAlso dicFree(kv.Key) IsNot Nothing Then
-                    If dicFree(kv.Key).Length > 0 AndAlso Not dicFree(kv.Key).Contains(CInt(decValue)) Then Return False
+                If mdicFree.ContainsKey(kv.Key) Then
+                    If mdicFree(kv.Key).Length > 0 AndAlso Not mdicFree(kv.Key).Contains(CInt(decValue)) Then Return False
                 ElseIf gPara基本(kv.Key).blnWhereFlag Then
                     If decValue < gPara基本(kv.Key).lngFrom OrElse decValue > gPara基本(kv.Key).lngTo Then Return False
                 End If
