@@ -47,7 +47,7 @@ Public Class ReportTests
     <Fact>
     Public Sub ImmediatePrintGoesToTheIniPrinterWithoutADialog()
         ProgramHost.WriteIni(TestStore.Sample().Save(), Sub(ini) ini.Xmlプリンター = "PDF")
-        Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim before As Integer = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").Length, 0)
         Dim blnDialog As Boolean = False
         ProgramHost.Run(
