@@ -34,7 +34,8 @@ Namespace DataDynamics.ActiveReports
         Public Visible As Boolean = True
     End Class
 
-    Public Class Label
+    ''' <summary>A control that prints text, bound to a field when DataField is set.</summary>
+    Public MustInherit Class ARTextControl
         Inherits ARControl
         Public Text As String = ""
         Public Font As New Font("Noto Sans CJK JP", 9)
@@ -42,12 +43,12 @@ Namespace DataDynamics.ActiveReports
         Public Alignment As StringAlignment = StringAlignment.Near
     End Class
 
+    Public Class Label
+        Inherits ARTextControl
+    End Class
+
     Public Class TextBox
-        Inherits ARControl
-        Public Text As String = ""
-        Public Font As New Font("Noto Sans CJK JP", 9)
-        Public DataField As String = ""
-        Public Alignment As StringAlignment = StringAlignment.Near
+        Inherits ARTextControl
         Public SummaryRunning As SummaryRunning = SummaryRunning.None
         Public SummaryType As SummaryType = SummaryType.None
     End Class
@@ -304,18 +305,9 @@ Namespace DataDynamics.ActiveReports
             Dim c As ARControl
             Select Case xc.Name
                 Case "Label"
-                    Dim lbl As New Label
-                    lbl.Text = xc.GetAttribute("Text")
-                    lbl.DataField = xc.GetAttribute("DataField")
-                    lbl.Font = ReadFont(xc)
-                    lbl.Alignment = ReadAlign(xc)
-                    c = lbl
+                    c = New Label
                 Case "TextBox"
                     Dim txt As New TextBox
-                    txt.Text = xc.GetAttribute("Text")
-                    txt.DataField = xc.GetAttribute("DataField")
-                    txt.Font = ReadFont(xc)
-                    txt.Alignment = ReadAlign(xc)
                     If xc.HasAttribute("SummaryRunning") Then txt.SummaryRunning = CType([Enum].Parse(GetType(SummaryRunning), xc.GetAttribute("SummaryRunning")), SummaryRunning)
                     If xc.HasAttribute("SummaryType") Then txt.SummaryType = CType([Enum].Parse(GetType(SummaryType), xc.GetAttribute("SummaryType")), SummaryType)
                     c = txt
@@ -324,6 +316,13 @@ Namespace DataDynamics.ActiveReports
                 Case Else
                     Throw New FormatException("unknown layout control: " & xc.Name)
             End Select
+            Dim tc As ARTextControl = TryCast(c, ARTextControl)
+            If tc IsNot Nothing Then
+                tc.Text = xc.GetAttribute("Text")
+                tc.DataField = xc.GetAttribute("DataField")
+                tc.Font = ReadFont(xc)
+                tc.Alignment = ReadAlign(xc)
+            End If
             c.Name = xc.GetAttribute("Name")
             c.Left = Num(xc, "Left", 0)
             c.Top = Num(xc, "Top", 0)
@@ -418,14 +417,8 @@ Namespace DataDynamics.ActiveReports
 
         ''' <summary>Bound controls take their field's value as text.</summary>
         Private Sub BindFields(ByVal sec As Section)
-            For Each c As ARControl In sec.Controls
-                If TypeOf c Is Label Then
-                    Dim lbl As Label = CType(c, Label)
-                    If lbl.DataField <> "" AndAlso Fields.Contains(lbl.DataField) Then lbl.Text = FieldText(lbl.DataField)
-                ElseIf TypeOf c Is TextBox Then
-                    Dim txt As TextBox = CType(c, TextBox)
-                    If txt.DataField <> "" AndAlso Fields.Contains(txt.DataField) Then txt.Text = FieldText(txt.DataField)
-                End If
+            For Each tc As ARTextControl In sec.Controls.OfType(Of ARTextControl)()
+                If tc.DataField <> "" AndAlso Fields.Contains(tc.DataField) Then tc.Text = FieldText(tc.DataField)
             Next
         End Sub
 
@@ -441,14 +434,10 @@ Namespace DataDynamics.ActiveReports
             For Each c As ARControl In sec.Controls
                 Dim it As New PageItem With {.Name = c.Name, .Left = c.Left, .Top = c.Top, .Width = c.Width, .Height = c.Height,
                                              .Visible = c.Visible, .mcontrol = c}
-                If TypeOf c Is Label Then
-                    Dim lbl As Label = CType(c, Label)
-                    it.Kind = "Label" : it.Text = lbl.Text : it.Font = lbl.Font : it.Alignment = lbl.Alignment
-                ElseIf TypeOf c Is TextBox Then
-                    Dim txt As TextBox = CType(c, TextBox)
-                    it.Kind = "TextBox" : it.Text = txt.Text : it.Font = txt.Font : it.Alignment = txt.Alignment
-                Else
-                    it.Kind = "Line"
+                it.Kind = c.GetType().Name
+                Dim tc As ARTextControl = TryCast(c, ARTextControl)
+                If tc IsNot Nothing Then
+                    it.Text = tc.Text : it.Font = tc.Font : it.Alignment = tc.Alignment
                 End If
                 band.Items.Add(it)
             Next
