@@ -347,9 +347,15 @@ Namespace Frmプリント範囲
             MyBase.OnKeyDown(e)
         End Sub
 
-        ''' <summary>A key of the panel, pressed or clicked: hands its meaning to Frmプリント範囲_Out.</summary>
+        ''' <summary>
+        ''' A key of the panel, pressed or clicked: checks the focused entry as leaving it would, then
+        ''' hands the key's meaning to Frmプリント範囲_Out. Mono leaves no control with the keyboard
+        ''' focus when a form shown from here closes, and a click on the list that was active does
+        ''' not take it back, so the active control gets the focus again afterwards.
+        ''' </summary>
         Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
             If Not Fkey(e) Then Exit Sub
+            If TypeOf ActiveControl Is NnsTextBox.NnsTextBox Then subTxt_Check(CType(ActiveControl, NnsTextBox.NnsTextBox))
             Select Case e
                 Case 1 : RaiseEvent Frmプリント範囲_Out(eFunctionKey.F12)
                 Case 3 : RaiseEvent Frmプリント範囲_Out(eFunctionKey.F4)
@@ -360,6 +366,7 @@ Namespace Frmプリント範囲
                 Case 13 : sub担当者変更()
                 Case 17 : RaiseEvent Frmプリント範囲_Out(eFunctionKey.F7)
             End Select
+            If Not IsDisposed AndAlso ActiveControl IsNot Nothing Then ActiveControl.Focus()
         End Sub
 
         ''' <summary>担当者: asks for an operator number and shows it in the header.</summary>

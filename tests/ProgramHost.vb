@@ -95,6 +95,20 @@ Friend Class ProgramHost
     End Sub
 
     ''' <summary>
+    ''' A key typed on the keyboard: posted, as Mono's X11 driver posts it, to the window that holds
+    ''' the keyboard focus (to none when no window holds it), and routed by the message loop.
+    ''' </summary>
+    Public Shared Sub TypeKey(ByVal key As Keys)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim xplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim msgType As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim hwnd As Object = xplat.GetMethod("GetFocus", flags).Invoke(Nothing, Nothing)
+        xplat.GetMethod("PostMessage", flags, Nothing, {GetType(IntPtr), msgType, GetType(IntPtr), GetType(IntPtr)}, Nothing) _
+            .Invoke(Nothing, {hwnd, [Enum].ToObject(msgType, &H100), New IntPtr(key), IntPtr.Zero})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Runs act on the next form that appears and fits match (a message box, a save dialog, a
     ''' preview), from a timer of the UI thread, so it can answer a modal form.
     ''' </summary>

@@ -28,10 +28,12 @@ Public Class SelectionTests
                 lstStore.SetItemChecked(1, True)
                 Dim lstItem As CheckedListBox = ListOf(dlg, "アイテム*:")
                 lstItem.Focus()
-                lstItem.SetItemChecked(lstItem.Items.IndexOf("101 シャツ"), True)
-                dlg.txt日付From.Focus()
+                ' A first output: its forms close and leave the list active, as after a click on it.
                 ProgramHost.WhenSaveDialog(Nothing)
-                ProgramHost.PressKey(dlg, Keys.F8)
+                ProgramHost.TypeKey(Keys.F8)
+                lstItem.SetItemChecked(lstItem.Items.IndexOf("101 シャツ"), True)
+                ProgramHost.WhenSaveDialog(Nothing)
+                ProgramHost.TypeKey(Keys.F8)
             End Sub)
         Assert.Contains(5, got)
         Assert.Contains(102, got)
@@ -48,13 +50,22 @@ Public Class SelectionTests
             Sub(dlg)
                 messages = ProgramHost.PanelMessages(dlg)
                 TestStore.EnterSamplePeriods(dlg)
+                AddHandler gFrm集計明細.Shown, Sub() blnOutput = True
+                dlg.txt日付From.Focus()
+                dlg.txt日付From.Text = "2026/13/45"
+                ' The key typed at once, the bad date still in the focused box.
+                ProgramHost.WhenSaveDialog(Nothing)
+                ProgramHost.TypeKey(Keys.F8)
+                Assert.Equal({"基準日付を設定してください。", "入力エラー"}, messages.Where(Function(m) m <> ""))
+                dlg.txt日付From.Text = "2026/12/10"
+                dlg.txt年月日２From.Focus()
+                Assert.False(dlg.mblnERR_On)
                 dlg.txt日付From.Focus()
                 dlg.txt日付From.Text = "2026/13/45"
                 dlg.txt年月日２From.Focus()
                 Application.DoEvents()
                 Assert.True(dlg.mblnERR_On)
                 Assert.True(dlg.txt日付From.Focused)
-                AddHandler gFrm集計明細.Shown, Sub() blnOutput = True
                 ProgramHost.PressKey(dlg, Keys.F5)
                 dlg.txt日付From.Text = "2026/12/10"
                 dlg.txt年月日２From.Focus()
