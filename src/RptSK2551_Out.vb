@@ -744,7 +744,7 @@ Public Class RptSK2551_Out
             labelData(intCol, 5).Text = ""
 
             '売上率
-            If CDec(myData(strURKEI)) <= 0 Or CDec(myData(strLOSS)) <= 0 Then
+            If CDec(myData(strURKEI)) <= 0 Or CDec(myData(strLOSS)) <= 0 Or CDec(myData(strUKEI)) <= 0 Then
 
                 labelData(intCol, 6).Text = ""
 

@@ -578,9 +578,9 @@ Partial Public Class mFrmSK2551
                         strData = strData & Format(CDec(dtrw(strHEADREC2)) / CDec(dtrw(strHEADREC0)) * 100, "0.0") & ","
                     End If
                     ' Loss rate divides LOSS by UKEI, not by URKEI: LOSS 30 over UKEI 1200 gives
-                    ' 2.5. URKEI still has to be positive, and only a zero UKEI is blocked, so a
-                    ' negative UKEI yields a negative rate.
-                    If CDec(dtrw(strHEADREC0)) <= 0 Or CDec(dtrw(strHEADREC1)) <= 0 Or CDec(dtrw(strHEADREC5)) = 0 Then
+                    ' 2.5. URKEI and UKEI both have to be positive, so a negative rate never
+                    ' appears.
+                    If CDec(dtrw(strHEADREC0)) <= 0 Or CDec(dtrw(strHEADREC1)) <= 0 Or CDec(dtrw(strHEADREC5)) <= 0 Then
                         strData = strData & "0,"
                     Else
                         strData = strData & Format(CDec(dtrw(strHEADREC1)) / CDec(dtrw(strHEADREC5)) * 100, "0.0") & ","
@@ -591,7 +591,7 @@ Partial Public Class mFrmSK2551
                     If CDec(dtrw("URKEI0")) <= 0 Or CDec(dtrw(strHEADREC0)) <= 0 Then
                         strData = strData & "0,"
                     Else
-                        strData = strData & Format(CDec(dtrw(strHEADREC0)) / CDec(dtrw("URKEI0")) * 100, "0.0") & "D,"
+                        strData = strData & Format(CDec(dtrw(strHEADREC0)) / CDec(dtrw("URKEI0")) * 100, "0.0") & ","
                     End If
 
                     strData = strData & Format(CDec(dtrw(strHEADREC4)), "0") & ","

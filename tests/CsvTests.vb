@@ -29,8 +29,10 @@ Public Class CsvTests
         Assert.Equal({"101", "102", "201", "301"}, lines.Skip(4).Select(Function(l) l.Split(","c)(0)))
         Dim shirt() As String = lines(4).Split(","c)
         Assert.Equal(2 + 80 + 1, shirt.Length)
-        Assert.Equal({"シャツ", "16000", "57.1", "84.2", "37.5", "0", "100.0D", "20000", "37.5"}, shirt.Skip(1).Take(9))
-        Assert.Equal({"10000", "35.7", "100.0", "40.0", "0", "62.5D"}, shirt.Skip(10).Take(6))
+        Assert.Equal({"シャツ", "16000", "57.1", "84.2", "37.5", "0", "100.0", "20000", "37.5"}, shirt.Skip(1).Take(9))
+        Assert.Equal({"10000", "35.7", "100.0", "40.0", "0", "62.5"}, shirt.Skip(10).Take(6))
+        Dim stationery() As String = lines(7).Split(","c)
+        Assert.Equal({"10.4", "0"}, {stationery(6), stationery(22)})
         Assert.Contains("CSV書出し済", messages)
         Assert.Equal(Path.GetDirectoryName(strFile), ProgramHost.ReadIni().XmlCSV_WRITE_PATHLast)
     End Sub

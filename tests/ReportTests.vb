@@ -27,6 +27,8 @@ Public Class ReportTests
         Assert.Equal({"16", "57.1%", "84.2%", "37.5%", "", "", "100.0%", "20", "37.5D"},
                      Enumerable.Range(1, 9).Select(Function(m) shirt("lblData1_" & m).Text))
         Assert.Equal({"10", "35.7%", "100.0%"}, Enumerable.Range(1, 3).Select(Function(m) shirt("lblData2_" & m).Text))
+        ' Store 301 (no master, so no name): LOSS 500 over UKEI 4800 overall; UKEI -200 in 60 OEM prints no rate.
+        Assert.Equal({"10.4%", "", ""}, Enumerable.Range(1, 3).Select(Function(g) rows(7)("lblData" & g & "_6").Text))
         Assert.Equal(Color.White, shirt.BackColor)
         Assert.Equal(Color.WhiteSmoke, rows(1).BackColor)
         Assert.False(shirt("lblData1_1").Font.Bold)
