@@ -251,6 +251,8 @@ Partial Public Class mFrmSK2551
 
         '画面定義XML
         Call subXml_画面定義_Read()
+        ' A layout file that cannot be read has closed the form; nothing after this may run.
+        If Me.IsDisposed Then Exit Sub
 
 
         'システム（取得と設定
@@ -281,6 +283,8 @@ Partial Public Class mFrmSK2551
     ''' </summary>
     Private Sub FrmSK2551_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim i As Integer
+        ' Mono raises Shown even for a form that Load has already closed.
+        If Me.IsDisposed Then Exit Sub
 
         '初期条件入力
         With gFrmプリント範囲
@@ -486,6 +490,8 @@ Partial Public Class mFrmSK2551
                     End If
                 End With
                 objStreamReader.Close()
+                ' Mono ignores Close on a disabled form, so the host is enabled first.
+                Me.Enabled = True
                 Me.Close()
             End Try
         Else

@@ -58,10 +58,11 @@ Friend Class ProgramHost
 
     ''' <summary>
     ''' Runs the program until it ends; steps run on the range dialog once it has shown (after its
-    ''' ShownGo and Disp_New_Go), then F1 終了 ends the program unless the steps did. The command
-    ''' line the program reads is the test runner's own.
+    ''' ShownGo and Disp_New_Go), then F1 終了 ends the program unless the steps did. atStart runs
+    ''' on the program's thread before its form loads. The command line the program reads is the
+    ''' test runner's own.
     ''' </summary>
-    Public Shared Sub Run(ByVal steps As Action(Of Frmプリント範囲.mFrmプリント範囲))
+    Public Shared Sub Run(ByVal steps As Action(Of Frmプリント範囲.mFrmプリント範囲), Optional ByVal atStart As Action = Nothing)
         ResetProgram()
         Dim dlg As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
         Dim failure As Exception = Nothing
@@ -77,6 +78,7 @@ Friend Class ProgramHost
         Dim thr As New Thread(
             Sub()
                 Try
+                    If atStart IsNot Nothing Then atStart()
                     Application.Run(New mFrmSK2551())
                 Catch ex As Exception
                     failure = ex

@@ -34,4 +34,13 @@ Public Class StartTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub UnreadableScreenDefinitionEndsTheProgramAfterItsMessage()
+        ProgramHost.WriteIni(New TestStore(20).Save())
+        File.WriteAllText(ProgramHost.LayoutFile, "<XmlData><broken")
+        Dim messages As New List(Of String)
+        ProgramHost.Run(Sub(dlg) messages.Add("range dialog shown"), Sub() ProgramHost.WhenMessage(AddressOf messages.Add))
+        Assert.Equal({"画面定義エラー"}, messages)
+    End Sub
+
 End Class
