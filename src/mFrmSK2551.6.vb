@@ -112,16 +112,16 @@ Partial Public Class mFrmSK2551
                 rw_Main.Item("Y_RANKU") = 0
             Else
                 ' For type 7 the running value is a count of nonzero rows, not a sum. It is
-                ' compared against decWork minus each threshold, so ranks run 1, 2, 3 down the
-                ' list instead of 3, 2, 1.
+                ' compared against decWork minus each threshold, and ranks run 3, 2, 1 down the
+                ' list as for the other types.
                 If gintRbn3_Type = 7 Then
                     decWorkA_Kei = decWorkA_Kei + 1
                     If decWorkA_Kei < decWork - decTableB Then
-                        rw_Main.Item("Y_RANKU") = 1
+                        rw_Main.Item("Y_RANKU") = 3
                     ElseIf decWorkA_Kei < decWork - decTableA Then
                         rw_Main.Item("Y_RANKU") = 2
                     Else
-                        rw_Main.Item("Y_RANKU") = 3
+                        rw_Main.Item("Y_RANKU") = 1
                     End If
                 Else
                     ' Running total down the sorted list. For example, with decWork 1000,
