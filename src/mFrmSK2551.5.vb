@@ -228,7 +228,7 @@ Partial Public Class mFrmSK2551
                     'プリンタ設定
                     Dim FrmSK2551A_設定 As New FrmSK2551A_設定
                     FrmSK2551A_設定.ShowDialog()
-                    FrmSK2551A_設定 = Nothing
+                    FrmSK2551A_設定.Dispose()
                     .CntFP.cntsubFP_Disp(1)
                 Case eFunctionKey.F12
                     '終了
@@ -242,7 +242,7 @@ Partial Public Class mFrmSK2551
                         If Me.Fncデータ取得実行() Then
                             gintPrintType = 1
                             objFRM設定.ShowDialog()
-                            objFRM設定 = Nothing
+                            objFRM設定.Dispose()
                         End If
                     End If
                 Case eFunctionKey.F9
@@ -259,7 +259,7 @@ Partial Public Class mFrmSK2551
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             gFrmプリント範囲.CntFP.Refresh()
                             objFRM設定.ShowDialog()
-                            objFRM設定 = Nothing
+                            objFRM設定.Dispose()
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) Then gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                             End With
@@ -281,7 +281,7 @@ Partial Public Class mFrmSK2551
                             If intret = 0 Then
                                 gintPrintType = 3
                                 objFRM設定.ShowDialog()
-                                objFRM設定 = Nothing
+                                objFRM設定.Dispose()
                             End If
                         Else
                             With gobjCommDB
