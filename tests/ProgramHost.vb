@@ -130,11 +130,13 @@ Friend Class ProgramHost
         tmr.Start()
     End Sub
 
-    ''' <summary>Closes the next message box and hands its text to seen.</summary>
+    ''' <summary>Closes the next message box and hands its text to seen. Mono never disposes a message
+    ''' box, so it leaves its owner first: its finalizer would lay out an owner already finalized.</summary>
     Public Shared Sub WhenMessage(ByVal seen As Action(Of String))
         WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
                   Sub(f)
                       seen(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                      f.Owner = Nothing
                       f.Close()
                   End Sub)
     End Sub
