@@ -1,6 +1,6 @@
 Imports System.Data.OracleClient
-Imports ActiveReports
-Imports ActiveReports.Export.Pdf
+Imports DataDynamics.ActiveReports
+Imports DataDynamics.ActiveReports.Export.Pdf
 Imports System.Data.SqlClient
 Imports SK2551.ModSK2551A_Main
 

@@ -19,7 +19,6 @@ Partial Public Class mFrmSK2551
     ''' least 19 elements; a non-numeric field makes CInt or CLng throw.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
 
         With gudt項目Data(intI)
             .mstrName = strData(1)
@@ -85,7 +84,6 @@ Partial Public Class mFrmSK2551
     ''' Needs at least 31 elements, since names are read from indexes 1 to 30.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
 
         With gudt帳票ヘッダー項目Data(intI)
             .mstrHeaderNm1 = strData(1)
@@ -160,10 +158,7 @@ Partial Public Class mFrmSK2551
         '2008/04/25 UPD Start --------------------
 
         Dim objCls日付管理 As cls共通.mCls日付管理
-        Dim frmFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
-        Dim intKikan As Integer
-        Dim intYear As Integer
 
 
         'システム日付から処理対象期間を求める
@@ -208,7 +203,6 @@ Partial Public Class mFrmSK2551
     '備考     :
     '****************************************************************
     Public Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-        Dim frmFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
     End Sub
 
@@ -221,7 +215,6 @@ Partial Public Class mFrmSK2551
     '備考     :
     '****************************************************************
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim frmFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
         ' Returns when the dialog has not been created. Otherwise the cancel flag is always reset
         ' after each focus-leave.
         If gFrmプリント範囲 Is Nothing Then Exit Sub
@@ -304,7 +297,6 @@ Partial Public Class mFrmSK2551
     '****************************************************************
 
     Public Sub gFrmプリント範囲_Got(ByVal e As Integer)
-        Dim frmFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
         ' A repeated Got for the same control does nothing. The free-selection setups for 5, 102
         ' and 105 each run at most once, because their flags are never cleared here.
@@ -509,7 +501,7 @@ Partial Public Class mFrmSK2551
     End Function
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim intRECměCount As Integer
+        Dim intREC_Cnt As Integer
         Dim intLOOP_Cnt As Integer
         Dim intHEAD_Cnt As Integer
         Dim dtrw As System.Data.DataRow
@@ -529,17 +521,17 @@ Partial Public Class mFrmSK2551
 
         With gFrmプリント範囲
             '全件数を求める
-            intRECměCount = gdtbMain.Rows.Count
+            intREC_Cnt = gdtbMain.Rows.Count
             ' The progress maximum is the row count minus one. On an empty table it becomes -1,
             ' the loop never runs and the function returns True, leaving only the header rows.
-            gFrmプリント範囲.CntFP.mcntFPintPbar(0) = intRECměCount - 1
+            gFrmプリント範囲.CntFP.mcntFPintPbar(0) = intREC_Cnt - 1
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 0
             intHEAD_Cnt = 0
 
             fncCSV_Write_Item = True
         End With
 
-        For intLOOP_Cnt = 0 To intRECměCount - 1
+        For intLOOP_Cnt = 0 To intREC_Cnt - 1
             With gFrmプリント範囲
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intLOOP_Cnt
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
@@ -619,7 +611,6 @@ Partial Public Class mFrmSK2551
 
     End Function
     Private Function FncCSV_Write(ByVal strData As String) As Boolean
-        Dim strKEY As String
         FncCSV_Write = True
 
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = True Then
@@ -639,7 +630,6 @@ Partial Public Class mFrmSK2551
     '備　考  :
     '*********************************************************************************
     Private Sub subdtbData_To_dtbMain_Syori(ByVal intType As Integer)
-        Dim intCol_Cnt As Integer
         Dim intData_Cnt As Integer
 
         ' Types 0 and 1 copy every row of gudtOutTable_1. Only type 0 also builds the subtitle
