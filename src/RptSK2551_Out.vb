@@ -946,225 +946,218 @@ Public Class RptSK2551_Out
 
         ' Option group 2 goes to lbl11, group 1 to lbl12 and group 3 to lbl13. Each label is made
         ' visible only when its group's mintFlag is 1.
-        Dim i15 As Integer = 2
-        If gudtラジオボックス項目Data(i15).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
             lbl11.Visible = True
 
             ' The text is the group name, two spaces, then the caption of the chosen option. A
             ' type outside 1 to 8 leaves the label visible with its layout text.
             Select Case gintRbn2_Type
                 Case 1
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm1
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm1
 
                 Case 2
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm2
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm2
 
                 Case 3
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm3
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm3
 
                 Case 4
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm4
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm4
 
                 Case 5
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm5
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm5
 
                 Case 6
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm6
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm6
 
                 Case 7
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm7
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm7
 
                 Case 8
-                    lbl11.Text = gudtラジオボックス項目Data(i15).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i15).mstrchkNm8
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm8
 
             End Select
         End If
 
         'ラジオボタン表示
 
-        Dim i25 As Integer = 1
-        If gudtラジオボックス項目Data(i25).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ1).mintFlag = 1 Then
             lbl12.Visible = True
 
             Select Case gintRbn1_Type
                 Case 1
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm1
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm1
 
                 Case 2
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm2
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm2
 
                 Case 3
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm3
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm3
 
                 Case 4
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm4
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm4
 
                 Case 5
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm5
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm5
 
                 Case 6
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm6
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm6
 
                 Case 7
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm7
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm7
 
                 Case 8
-                    lbl12.Text = gudtラジオボックス項目Data(i25).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i25).mstrchkNm8
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm8
 
             End Select
         End If
 
-        Dim i6 As Integer = 3
-        If gudtラジオボックス項目Data(i6).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ3).mintFlag = 1 Then
             lbl13.Visible = True
 
             Select Case gintRbn3_Type
                 Case 1
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm1
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1
 
                 Case 2
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm2
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2
 
                 Case 3
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm3
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3
 
                 Case 4
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm4
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4
 
                 Case 5
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm5
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm5
 
                 Case 6
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm6
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm6
 
                 Case 7
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm7
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm7
 
                 Case 8
-                    lbl13.Text = gudtラジオボックス項目Data(i6).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(i6).mstrchkNm8
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm8
 
             End Select
         End If
 
         '▼帳票ヘッダーデータ設定処理
 
-        Dim i20 As Integer = 1
-
         ' First caption row: one caption per column group, all from header entry 1.
-        lblH1_1.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm1
-        lblH1_2.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm2
-        lblH1_3.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm3
-        lblH1_4.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm4
-        lblH1_5.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm5
-        lblH1_6.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm6
-        lblH1_7.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm7
-        lblH1_8.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm8
-        lblH1_9.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm9
-        lblH1_10.Text = gudt帳票ヘッダー項目Data(i20).mstrHeaderNm10
-
-        Dim i21 As Integer = 2
+        lblH1_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm1
+        lblH1_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm2
+        lblH1_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm3
+        lblH1_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm4
+        lblH1_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm5
+        lblH1_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm6
+        lblH1_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm7
+        lblH1_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm8
+        lblH1_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm9
+        lblH1_10.Text = gudt帳票ヘッダー項目Data(C_ヘッダー1).mstrHeaderNm10
 
         ' Second caption row: the same nine measure captions from header entry 2 repeat in every
         ' group, with measure m of group g in lblH2_g_m.
-        lblH2_1_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_1_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_1_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_1_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_1_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_1_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_1_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_1_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_1_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_1_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_1_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_1_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_1_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_1_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_1_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_1_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_1_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_1_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_2_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_2_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_2_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_2_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_2_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_2_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_2_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_2_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_2_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_2_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_2_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_2_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_2_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_2_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_2_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_2_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_2_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_2_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_3_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_3_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_3_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_3_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_3_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_3_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_3_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_3_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_3_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_3_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_3_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_3_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_3_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_3_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_3_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_3_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_3_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_3_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_4_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_4_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_4_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_4_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_4_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_4_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_4_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_4_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_4_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_4_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_4_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_4_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_4_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_4_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_4_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_4_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_4_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_4_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_5_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_5_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_5_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_5_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_5_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_5_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_5_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_5_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_5_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_5_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_5_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_5_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_5_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_5_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_5_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_5_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_5_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_5_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_6_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_6_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_6_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_6_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_6_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_6_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_6_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_6_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_6_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_6_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_6_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_6_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_6_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_6_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_6_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_6_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_6_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_6_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_7_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_7_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_7_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_7_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_7_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_7_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_7_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_7_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_7_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_7_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_7_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_7_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_7_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_7_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_7_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_7_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_7_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_7_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_8_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_8_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_8_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_8_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_8_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_8_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_8_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_8_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_8_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_8_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_8_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_8_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_8_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_8_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_8_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_8_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_8_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_8_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_9_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_9_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_9_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_9_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_9_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_9_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_9_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_9_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_9_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_9_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_9_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_9_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_9_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_9_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_9_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_9_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_9_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_9_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
-        lblH2_10_1.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm1
-        lblH2_10_2.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm2
-        lblH2_10_3.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm3
-        lblH2_10_4.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm4
-        lblH2_10_5.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm5
-        lblH2_10_6.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm6
-        lblH2_10_7.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm7
-        lblH2_10_8.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm8
-        lblH2_10_9.Text = gudt帳票ヘッダー項目Data(i21).mstrHeaderNm9
+        lblH2_10_1.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm1
+        lblH2_10_2.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm2
+        lblH2_10_3.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm3
+        lblH2_10_4.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm4
+        lblH2_10_5.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm5
+        lblH2_10_6.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm6
+        lblH2_10_7.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm7
+        lblH2_10_8.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm8
+        lblH2_10_9.Text = gudt帳票ヘッダー項目Data(C_ヘッダー2).mstrHeaderNm9
 
         '2010.06.02
         labelData(1, 1) = lblData1_1
