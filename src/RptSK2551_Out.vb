@@ -14,7 +14,7 @@ Public Class RptSK2551_Out
     ''' Stripe counter for Detail_Format, reset to 1 in DataInitialize. It advances only on rows
     ''' whose BUMONCD is not 99999, so those rows do not shift the alternation of the others.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintStripe As Integer = 1
     Dim mintGyo As Integer  '行数カウント用
     Dim mintDataMax As Integer
     ''' <summary>
@@ -22,7 +22,7 @@ Public Class RptSK2551_Out
     ''' hold every row to print at that point. Rows added later are never fetched, because FetchData
     ''' stops at this count, and the progress maximum in DataInitialize is set from it as well.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count '選択データMAX
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count '選択データMAX
     Dim mintMaxPage As Integer
     Dim mintPage As Integer
     Dim mbln1LinePrint As Boolean  '１行印字用
@@ -657,7 +657,7 @@ Public Class RptSK2551_Out
 
         ' Restart the stripe so the first qualifying detail row prints White and the second
         ' WhiteSmoke.
-        i = 1
+        mintStripe = 1
 
         '初期設定
         mintPage = 0
@@ -676,7 +676,7 @@ Public Class RptSK2551_Out
 
         ' Progress maximum is the row count captured at construction. FetchData sets the position
         ' to mintI after each row, so the two meet on the last row.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
     ''' <summary>
@@ -695,9 +695,9 @@ Public Class RptSK2551_Out
         Dim strUKEI As String = ""
 
 
-        ' mintI is 0-based, so the last row read is mintDitailMax - 1. With an empty gdtbMain, the
+        ' mintI is 0-based, so the last row read is mintDetailMax - 1. With an empty gdtbMain, the
         ' first call ends the report with no detail rows.
-        If mintI > (mintDitailMax - 1) Then
+        If mintI > (mintDetailMax - 1) Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -775,7 +775,7 @@ Public Class RptSK2551_Out
         Next
 
         ' Advanced before the progress update so the panel shows the count of rows already done,
-        ' starting at 1 and ending at mintDitailMax.
+        ' starting at 1 and ending at mintDetailMax.
         mintI = mintI + 1   '１行進める
 
         gcntFP.mcntFPintPbar(1) = mintI
@@ -800,17 +800,17 @@ Public Class RptSK2551_Out
         Detail.AddBookmark("アイテム" & lblBUMON.Text)
 
         ' Rows with BUMONCD 99999 are kept out of the stripe. Only the other rows alternate
-        ' colours, and only they advance i.
+        ' colours, and only they advance mintStripe.
         If CInt(lblBUMONCD.Text) <> 99999 Then
 
-            ' Odd counts print White and even counts print WhiteSmoke. Since i restarts at 1, the
-            ' first qualifying row after DataInitialize is White.
-            If i Mod 2 = 0 Then
+            ' Odd counts print White and even counts print WhiteSmoke. Since mintStripe restarts at
+            ' 1, the first qualifying row after DataInitialize is White.
+            If mintStripe Mod 2 = 0 Then
                 Detail.BackColor = System.Drawing.Color.WhiteSmoke
             Else
                 Detail.BackColor = System.Drawing.Color.White
             End If
-            i = i + 1
+            mintStripe = mintStripe + 1
         Else
 
             ' Among BUMONCD 99999 rows, BUNRICD 9 prints on White and every other BUNRICD prints
@@ -829,7 +829,7 @@ Public Class RptSK2551_Out
 
         ' Reset to Regular on every row before any bold is applied. The same label objects print
         ' each row, so bold set for one row would otherwise carry into the next. Measures 2 and 7
-        ' are skipped here and in SubFontBoleSet, so they keep the layout's font on every row.
+        ' are skipped here and in SubFontBoldSet, so they keep the layout's font on every row.
         lblBUMON.Font = New Font(lblBUMON.Font, FontStyle.Regular)
 
         For intI = 1 To 10
@@ -851,7 +851,7 @@ Public Class RptSK2551_Out
 
                 If CInt(lblBUMONCD.Text) = 99999 Then
 
-                    Call SubFontBoleSet()
+                    Call SubFontBoldSet()
 
                 End If
 
@@ -859,7 +859,7 @@ Public Class RptSK2551_Out
 
                 If CInt(lblBUMONCD.Text) = 98 Then
 
-                    Call SubFontBoleSet()
+                    Call SubFontBoldSet()
 
                 End If
 
@@ -868,7 +868,7 @@ Public Class RptSK2551_Out
         ' Kept outside the Select because a BUNRICD of 99999 matches none of its Case values.
         If CInt(lblBUNRICD.Text) = 99999 And CInt(lblBUMONCD.Text) = 99999 Then
 
-            Call SubFontBoleSet()
+            Call SubFontBoldSet()
 
         End If
 
@@ -878,7 +878,7 @@ Public Class RptSK2551_Out
     ''' Makes the name and every measure except 2 and 7 bold on the current row. It never sets
     ''' Regular, so the caller must reset fonts beforehand, as Detail_Format does.
     ''' </summary>
-    Private Sub SubFontBoleSet()
+    Private Sub SubFontBoldSet()
 
         Dim i As Integer
         Dim j As Integer
@@ -915,7 +915,7 @@ Public Class RptSK2551_Out
         ' Criteria print in ascending POSY order, not in item-number order.
         strSort = " POSY "
 
-        Call subdtbTilet_New_Set(dtbNew)
+        Call subdtbTitle_New_Set(dtbNew)
 
         ' Starts at -1 so that, after Sub検索条件格納, intMax equals the row count minus one. With no
         ' active criteria it stays -1, and Sub検索条件設定 shows nothing.
@@ -1277,7 +1277,7 @@ Public Class RptSK2551_Out
     ''' Builds the empty criteria table. It must be given a table that lacks these columns, since
     ''' adding a column name twice throws.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         dtbtitle.Clear()
 

@@ -43,7 +43,6 @@ Public Class mFrmRptPrint
         Dim strPrinterNm As String
         Dim rptDocument As RptSK2551_Out
         Dim blnFoundFlag As Boolean
-        Dim mrepReportVisitor As RptSK2551_Out
 
         ' Both calls run before the mode switch, so every mode's log line follows them; the log
         ' reads gobjCommDB.mintPrintSEQ_999.
@@ -98,13 +97,13 @@ Public Class mFrmRptPrint
                 Me.Close()
                 gobjCommDB.psbログ出力(mstrPGMID & "," & Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "即印字 " & ",文書管理連番 :" & Format$(gobjCommDB.mintPrintSEQ_999, "00000000") & ",担当者 : " & Format$(gFrmプリント範囲.glngIni担当者, "####0"))
             Case 3
-                mrepReportVisitor = New RptSK2551_Out()
-                Me.Viewer1.Document = mrepReportVisitor.Document
+                rptDocument = New RptSK2551_Out()
+                Me.Viewer1.Document = rptDocument.Document
 
-                Call mrepReportVisitor.Run()
+                Call rptDocument.Run()
                 ' Run completes before the export; the output path comes from
                 ' mstrCSV_Write_File_Name even though the file is PDF.
-                PdfExport1.Export(mrepReportVisitor.Document, gobjCommDB.mstrCSV_Write_File_Name)
+                PdfExport1.Export(rptDocument.Document, gobjCommDB.mstrCSV_Write_File_Name)
                 Me.Close()
                 gobjCommDB.psbログ出力(mstrPGMID & "," & Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ " & ",文書管理連番 :" & Format$(gobjCommDB.mintPrintSEQ_999, "00000000") & ",担当者 : " & Format$(gFrmプリント範囲.glngIni担当者, "####0"))
         End Select
@@ -117,9 +116,9 @@ Public Class mFrmRptPrint
     End Sub
 
     Private Sub subCreateRun()
-        Dim mrepReportVisitor As New RptSK2551_Out()
-        Me.Viewer1.Document = mrepReportVisitor.Document
-        Call mrepReportVisitor.Run()
+        Dim rptDocument As New RptSK2551_Out()
+        Me.Viewer1.Document = rptDocument.Document
+        Call rptDocument.Run()
     End Sub
 
     Private Sub rptmFrmRptPrint_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
