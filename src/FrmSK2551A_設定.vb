@@ -54,10 +54,9 @@ Public Class FrmSK2551A_設定
 
 #Region "F-KEY設定"
     Private Sub FrmSK2551_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' Key codes 112 to 123 are F1 to F12; subtracting 111 gives the panel number, so F12 (123)
-        ' becomes 12, matching F実行.
-        If CInt(e.KeyCode) >= 112 And CInt(e.KeyCode) <= 123 Then
-            Call CntFP.cntFkey_Down_Chk(CInt((e.KeyCode)) - 111)
+        ' F1 to F12 become panel numbers 1 to 12, so F12 matches F実行.
+        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+            Call CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
     End Sub
 
