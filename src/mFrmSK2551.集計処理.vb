@@ -182,7 +182,7 @@ Partial Public Class mFrmSK2551
         Dim decLoss As Decimal
         Dim decURAGT As Decimal
         Dim decURKEI As Decimal
-        Dim intHINKUBN As Decimal
+        Dim intHINKUBN As Integer
 
         '---各変数を設定
         decURAGT = dRow("URIALL_SORI")
@@ -262,7 +262,7 @@ Partial Public Class mFrmSK2551
         ' Adds the current stock TOT1_UKEI into ZAIK0 and the product-type bucket, with the same
         ' mapping as sales.
         Dim decZAI1 As Decimal
-        Dim intHINKUBN As Decimal
+        Dim intHINKUBN As Integer
 
         decZAI1 = dRow("TOT1_UKEI")                         '---現在在庫
         intHINKUBN = CInt(dRow("GHINKUBN"))
