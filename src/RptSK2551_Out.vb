@@ -1315,7 +1315,7 @@ Public Class RptSK2551_Out
             c = gFrmプリント範囲
 
             Select Case i
-                Case 1
+                Case C_店舗
 
                     ' The store row also prints when gintIni処理店舗 is not 99999, even with the item
                     ' flag off. In that case only From is filled and TOFLAG stays 0, so no range
@@ -1345,7 +1345,7 @@ Public Class RptSK2551_Out
                         dtbTitle.Rows.Add(drwNEW)
                     End If
 
-                Case 2
+                Case C_年月
                     ' Item 2 follows the visibility of lbl年月 on the form, not its mintFlag.
                     If (gFrmプリント範囲.lbl年月.Visible = True) Then
                         intJ = intJ + 1
@@ -1357,7 +1357,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 3
+                Case C_日付
 
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
@@ -1373,7 +1373,7 @@ Public Class RptSK2551_Out
                         End If
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 4
+                Case C_大分
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1384,7 +1384,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 5
+                Case C_分類
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1395,7 +1395,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 6
+                Case C_部門
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1419,7 +1419,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = 0
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 7
+                Case C_仕入先
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1441,7 +1441,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = 0
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 8
+                Case C_メーカー
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1462,7 +1462,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = 0
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 9
+                Case C_商品
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1473,7 +1473,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 10
+                Case C_得意先
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1484,7 +1484,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 11
+                Case C_担当者
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1495,7 +1495,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 12
+                Case C_クラス
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1507,7 +1507,7 @@ Public Class RptSK2551_Out
                         dtbTitle.Rows.Add(drwNEW)
                     End If
 
-                Case 13
+                Case C_委託
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1518,7 +1518,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 14
+                Case C_レポート
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1529,7 +1529,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 15
+                Case C_レジ
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1540,7 +1540,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 16
+                Case C_品番
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1551,7 +1551,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 17
+                Case C_カラー
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1562,7 +1562,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 18
+                Case C_サイズ
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1573,7 +1573,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 19
+                Case C_季節
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1594,7 +1594,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = 0
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 20
+                Case C_年月日
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1605,7 +1605,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 21
+                Case C_年月日２
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1616,7 +1616,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 22
+                Case C_年月日３
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow
@@ -1627,7 +1627,7 @@ Public Class RptSK2551_Out
                         drwNEW.Item("TOFLAG") = c.gudt項目Data(i).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNEW)
                     End If
-                Case 23
+                Case C_年月日４
                     If (c.gudt項目Data(i).mintFlag = 1) Then
                         intJ = intJ + 1
                         drwNEW = dtbTitle.NewRow

@@ -284,7 +284,7 @@ Partial Public Class mFrmSK2551
                 lngDateFrom = CLng(Replace(gFrmプリント範囲.txt年月日２From.Text, "/", ""))
                 lngDateTo = CLng(Replace(gFrmプリント範囲.txt年月日２To.Text, "/", ""))
 
-                If gudt項目Data(21).mintFlag = 1 Then
+                If gudt項目Data(C_年月日２).mintFlag = 1 Then
                     ' From 0 with To at 99999999 or more means no date limit, so no date condition
                     ' is set.
                     If lngDateFrom = 0 And lngDateTo >= 99999999 Then

@@ -103,107 +103,107 @@ Partial Public Class mFrmSK2551
         sub各項目定義変換処理(strData, 0)
 
         strData = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strData, 1)
+        sub各項目定義変換処理(strData, C_店舗)
 
         strData = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strData, 2)
+        sub各項目定義変換処理(strData, C_年月)
 
         strData = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strData, 3)
+        sub各項目定義変換処理(strData, C_日付)
 
         strData = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strData, 4)
+        sub各項目定義変換処理(strData, C_大分)
 
         strData = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strData, 5)
+        sub各項目定義変換処理(strData, C_分類)
 
         strData = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strData, 6)
+        sub各項目定義変換処理(strData, C_部門)
 
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strData, 7)
+        sub各項目定義変換処理(strData, C_仕入先)
 
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strData, 8)
+        sub各項目定義変換処理(strData, C_メーカー)
 
         strData = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strData, 9)
+        sub各項目定義変換処理(strData, C_商品)
 
 
         strData = Split(mXml画面定義.Xml得意先, ",")
-        sub各項目定義変換処理(strData, 10)
+        sub各項目定義変換処理(strData, C_得意先)
 
         strData = Split(mXml画面定義.Xml担当者, ",")
-        sub各項目定義変換処理(strData, 11)
+        sub各項目定義変換処理(strData, C_担当者)
 
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strData, 12)
+        sub各項目定義変換処理(strData, C_クラス)
 
         strData = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strData, 13)
+        sub各項目定義変換処理(strData, C_委託)
 
         strData = Split(mXml画面定義.Xmlレポート, ",")
-        sub各項目定義変換処理(strData, 14)
+        sub各項目定義変換処理(strData, C_レポート)
 
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strData, 15)
+        sub各項目定義変換処理(strData, C_レジ)
 
         strData = Split(mXml画面定義.Xml品番, ",")
-        sub各項目定義変換処理(strData, 16)
+        sub各項目定義変換処理(strData, C_品番)
 
         strData = Split(mXml画面定義.Xmlカラー, ",")
-        sub各項目定義変換処理(strData, 17)
+        sub各項目定義変換処理(strData, C_カラー)
 
         strData = Split(mXml画面定義.Xmlサイズ, ",")
-        sub各項目定義変換処理(strData, 18)
+        sub各項目定義変換処理(strData, C_サイズ)
 
         strData = Split(mXml画面定義.Xml季節, ",")
-        sub各項目定義変換処理(strData, 19)
+        sub各項目定義変換処理(strData, C_季節)
 
         strData = Split(mXml画面定義.Xml年月日, ",")
-        sub各項目定義変換処理(strData, 20)
+        sub各項目定義変換処理(strData, C_年月日)
 
         strData = Split(mXml画面定義.Xml年月日２, ",")
-        sub各項目定義変換処理(strData, 21)
+        sub各項目定義変換処理(strData, C_年月日２)
 
         strData = Split(mXml画面定義.Xml年月日３, ",")
-        sub各項目定義変換処理(strData, 22)
+        sub各項目定義変換処理(strData, C_年月日３)
 
         strData = Split(mXml画面定義.Xml年月日４, ",")
-        sub各項目定義変換処理(strData, 23)
+        sub各項目定義変換処理(strData, C_年月日４)
 
         'チェックボックス
         strData = Split(mXml画面定義.Xmlチェック1, ",")
         ' The second argument is the table slot, not a position in the string.
-        subチェックボックス定義変換処理(strData, 1)
+        subチェックボックス定義変換処理(strData, C_チェック1)
 
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strData, 2)
+        subチェックボックス定義変換処理(strData, C_チェック2)
 
         'ラジオボックス
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
         ' The leading full-width space in the radio rows sits in field 0, which the reader never
         ' uses. The extra character therefore has no effect.
-        subラジオボックス定義変換処理(strData, 1)
+        subラジオボックス定義変換処理(strData, C_ラジオ1)
 
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strData, 2)
+        subラジオボックス定義変換処理(strData, C_ラジオ2)
 
         strData = Split(mXml画面定義.Xmlラジオ3, ",")
-        subラジオボックス定義変換処理(strData, 3)
+        subラジオボックス定義変換処理(strData, C_ラジオ3)
 
         '帳票ヘッダー
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 1)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 2)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 3)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 4)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         'プリンター
         gstrPrinterNm = mXml画面定義.Xmlプリンター

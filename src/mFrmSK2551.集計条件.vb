@@ -36,12 +36,12 @@ Partial Public Class mFrmSK2551
             '⑬レジ範囲
 
             '  取出項目
-            If gudt項目Data(1).mintFlag <> 0 Then
+            If gudt項目Data(C_店舗).mintFlag <> 0 Then
                 '全店
                 If gintIni処理店舗 = 99999 Then
                     '店舗範囲印字設定している場合
 
-                    If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then
+                    If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                         '共通FREE店舗
                         sub店舗_範囲_To_集計()
                     Else
@@ -69,7 +69,7 @@ Partial Public Class mFrmSK2551
             End If
 
             '大分類印字あり
-            If gudt項目Data(4).mintFlag = 1 Then
+            If gudt項目Data(C_大分).mintFlag = 1 Then
                 ' From 0 with To at or above the field's limit means no filter. This routine then
                 ' leaves blnWhereFlag as it was; only the store range sets it back to False.
                 If CLng(gFrmプリント範囲.txt大分類From.Text) = 0 And CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999 Then
@@ -79,7 +79,7 @@ Partial Public Class mFrmSK2551
                     ' When mintToTxtFlag is 1, both boxes give the range. Otherwise only From is
                     ' used and To copies it, so From 12 To 30 filters exactly 12. Every later
                     ' block follows the same rule.
-                    If gudt項目Data(4).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_大分).mintToTxtFlag = 1 Then
                         .gPara基本(4).lngFrom = CLng(gFrmプリント範囲.txt大分類From.Text)
                         .gPara基本(4).lngTo = CLng(gFrmプリント範囲.txt大分類To.Text)
 
@@ -92,12 +92,12 @@ Partial Public Class mFrmSK2551
                 End If
             End If
             '分類印字あり
-            If gudt項目Data(5).mintFlag = 1 Then
+            If gudt項目Data(C_分類).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999 Then
                     '全分類
                 Else
                     .gPara基本(5).blnWhereFlag = True
-                    If gudt項目Data(5).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_分類).mintToTxtFlag = 1 Then
                         .gPara基本(5).lngFrom = CLng(gFrmプリント範囲.txt分類From.Text)
                         .gPara基本(5).lngTo = CLng(gFrmプリント範囲.txt分類To.Text)
                     Else
@@ -111,10 +111,10 @@ Partial Public Class mFrmSK2551
 
             ' Department, supplier, maker, product and season run for any nonzero flag. The other
             ' items run only for flag 1.
-            If gudt項目Data(6).mintFlag <> 0 Then
+            If gudt項目Data(C_部門).mintFlag <> 0 Then
                 ' Flag 10 or 11 means a free selection list replaces the From/To boxes, and the
                 ' helper fills the filter itself.
-                If gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11 Then
+                If gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11 Then
                     '部門範囲
                     sub部門_範囲_To_集計()
                 Else
@@ -122,7 +122,7 @@ Partial Public Class mFrmSK2551
                         '全部門
                     Else
                         .gPara基本(6).blnWhereFlag = True
-                        If gudt項目Data(6).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_部門).mintToTxtFlag = 1 Then
                             .gPara基本(6).lngFrom = CLng(gFrmプリント範囲.txt部門From.Text)
                             .gPara基本(6).lngTo = CLng(gFrmプリント範囲.txt部門To.Text)
                         Else
@@ -135,8 +135,8 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(7).mintFlag <> 0 Then
-                If gudt項目Data(7).mintFlag = 10 Or gudt項目Data(7).mintFlag = 11 Then
+            If gudt項目Data(C_仕入先).mintFlag <> 0 Then
+                If gudt項目Data(C_仕入先).mintFlag = 10 Or gudt項目Data(C_仕入先).mintFlag = 11 Then
                     '仕入先範囲
                     sub仕入先_範囲_To_集計()
                 Else
@@ -144,7 +144,7 @@ Partial Public Class mFrmSK2551
                         '全仕入先
                     Else
                         .gPara基本(7).blnWhereFlag = True
-                        If gudt項目Data(7).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_仕入先).mintToTxtFlag = 1 Then
                             .gPara基本(7).lngFrom = CLng(gFrmプリント範囲.txt仕入先From.Text)
                             .gPara基本(7).lngTo = CLng(gFrmプリント範囲.txt仕入先To.Text)
                         Else
@@ -155,8 +155,8 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(8).mintFlag <> 0 Then
-                If gudt項目Data(8).mintFlag = 10 Or gudt項目Data(8).mintFlag = 11 Then
+            If gudt項目Data(C_メーカー).mintFlag <> 0 Then
+                If gudt項目Data(C_メーカー).mintFlag = 10 Or gudt項目Data(C_メーカー).mintFlag = 11 Then
                     'メーカー範囲
                     subメーカー_範囲_To_集計()
                 Else
@@ -164,7 +164,7 @@ Partial Public Class mFrmSK2551
                         '全メーカー
                     Else
                         .gPara基本(8).blnWhereFlag = True
-                        If gudt項目Data(8).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_メーカー).mintToTxtFlag = 1 Then
                             .gPara基本(8).lngFrom = CLng(gFrmプリント範囲.txtメーカーFrom.Text)
                             .gPara基本(8).lngTo = CLng(gFrmプリント範囲.txtメーカーTo.Text)
                         Else
@@ -178,12 +178,12 @@ Partial Public Class mFrmSK2551
             ' Item slots and filter slots are not numbered alike. Class is item 12 but filter 9,
             ' product is item 9 and filter 10, customer 10 and 12, consignment 13 and 19, report
             ' 14 and 15, register 15 and 20. Keep both indexes in step when moving a block.
-            If gudt項目Data(12).mintFlag = 1 Then
+            If gudt項目Data(C_クラス).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0 And CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999 Then
                     '全クラス
                 Else
                     .gPara基本(9).blnWhereFlag = True
-                    If gudt項目Data(12).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_クラス).mintToTxtFlag = 1 Then
                         .gPara基本(9).lngFrom = CLng(gFrmプリント範囲.txtクラスFrom.Text)
                         .gPara基本(9).lngTo = CLng(gFrmプリント範囲.txtクラスTo.Text)
                     Else
@@ -193,13 +193,13 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(9).mintFlag <> 0 Then
+            If gudt項目Data(C_商品).mintFlag <> 0 Then
                 ' This limit needs the 64-bit Long; it would overflow Integer.
                 If CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999 Then
                     '全商品
                 Else
                     .gPara基本(10).blnWhereFlag = True
-                    If gudt項目Data(9).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_商品).mintToTxtFlag = 1 Then
                         .gPara基本(10).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
                         .gPara基本(10).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
                     Else
@@ -211,12 +211,12 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(11).mintFlag = 1 Then
+            If gudt項目Data(C_担当者).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt担当者From.Text) = 0 And CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999 Then
                     '全担当者
                 Else
                     .gPara基本(11).blnWhereFlag = True
-                    If gudt項目Data(11).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_担当者).mintToTxtFlag = 1 Then
                         .gPara基本(11).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
                         .gPara基本(11).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
                     Else
@@ -226,12 +226,12 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(10).mintFlag = 1 Then
+            If gudt項目Data(C_得意先).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txt得意先From.Text) = 0 And CLng(gFrmプリント範囲.txt得意先To.Text) >= 9999999999999 Then
                     '全得意先
                 Else
                     .gPara基本(12).blnWhereFlag = True
-                    If gudt項目Data(10).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_得意先).mintToTxtFlag = 1 Then
                         .gPara基本(12).lngFrom = CLng(gFrmプリント範囲.txt得意先From.Text)
                         .gPara基本(12).lngTo = CLng(gFrmプリント範囲.txt得意先To.Text)
                     Else
@@ -241,14 +241,14 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(13).mintFlag = 1 Then
+            If gudt項目Data(C_委託).mintFlag = 1 Then
                 ' Only a To of exactly 999999999 counts as all consignments here. The other ranges
                 ' accept any To at or above their limit, so a larger To here still sets a filter.
                 If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) = 999999999 Then
                     '全委託
                 Else
                     .gPara基本(19).blnWhereFlag = True
-                    If gudt項目Data(13).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_委託).mintToTxtFlag = 1 Then
                         .gPara基本(19).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
                         .gPara基本(19).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
@@ -257,12 +257,12 @@ Partial Public Class mFrmSK2551
                     End If
                 End If
             End If
-            If gudt項目Data(14).mintFlag = 1 Then
+            If gudt項目Data(C_レポート).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999 Then
                     '全レポート
                 Else
                     .gPara基本(15).blnWhereFlag = True
-                    If gudt項目Data(14).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_レポート).mintToTxtFlag = 1 Then
                         .gPara基本(15).lngFrom = CLng(gFrmプリント範囲.txtレポートFrom.Text)
                         .gPara基本(15).lngTo = CLng(gFrmプリント範囲.txtレポートTo.Text)
                     Else
@@ -272,12 +272,12 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(15).mintFlag = 1 Then
+            If gudt項目Data(C_レジ).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtレジFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレジTo.Text) >= 9999 Then
                     '全レジ
                 Else
                     .gPara基本(20).blnWhereFlag = True
-                    If gudt項目Data(15).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_レジ).mintToTxtFlag = 1 Then
                         .gPara基本(20).lngFrom = CLng(gFrmプリント範囲.txtレジFrom.Text)
                         .gPara基本(20).lngTo = CLng(gFrmプリント範囲.txtレジTo.Text)
                     Else
@@ -286,7 +286,7 @@ Partial Public Class mFrmSK2551
                     End If
                 End If
             End If
-            If gudt項目Data(16).mintFlag = 1 Then
+            If gudt項目Data(C_品番).mintFlag = 1 Then
                 ' Item numbers are text, so the all test is a string comparison against a run of
                 ' z. The bounds go to gstrHINBANFrom and gstrHINBANTo rather than lngFrom and
                 ' lngTo. Only From is trimmed for the test; both values are stored as typed.
@@ -294,7 +294,7 @@ Partial Public Class mFrmSK2551
                     '全品番
                 Else
                     .gPara基本(26).blnWhereFlag = True
-                    If gudt項目Data(16).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_品番).mintToTxtFlag = 1 Then
                         .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                         .gstrHINBANTo = gFrmプリント範囲.txt品番To.Text
                     Else
@@ -304,12 +304,12 @@ Partial Public Class mFrmSK2551
                     End If
                 End If
             End If
-            If gudt項目Data(17).mintFlag = 1 Then
+            If gudt項目Data(C_カラー).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999 Then
                     '全カラー
                 Else
                     .gPara基本(27).blnWhereFlag = True
-                    If gudt項目Data(17).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_カラー).mintToTxtFlag = 1 Then
                         .gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
                         .gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
                     Else
@@ -318,12 +318,12 @@ Partial Public Class mFrmSK2551
                     End If
                 End If
             End If
-            If gudt項目Data(18).mintFlag = 1 Then
+            If gudt項目Data(C_サイズ).mintFlag = 1 Then
                 If CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999 Then
                     '全サイズ
                 Else
                     .gPara基本(28).blnWhereFlag = True
-                    If gudt項目Data(18).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_サイズ).mintToTxtFlag = 1 Then
                         .gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
                         .gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
                     Else
@@ -333,8 +333,8 @@ Partial Public Class mFrmSK2551
                 End If
             End If
 
-            If gudt項目Data(19).mintFlag <> 0 Then
-                If gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11 Then
+            If gudt項目Data(C_季節).mintFlag <> 0 Then
+                If gudt項目Data(C_季節).mintFlag = 10 Or gudt項目Data(C_季節).mintFlag = 11 Then
                     '季節範囲
                     sub季節_範囲_To_集計()
                 Else
@@ -342,7 +342,7 @@ Partial Public Class mFrmSK2551
                         '全季節
                     Else
                         .gPara基本(29).blnWhereFlag = True
-                        If gudt項目Data(19).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_季節).mintToTxtFlag = 1 Then
                             .gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                             .gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                         Else
@@ -358,7 +358,7 @@ Partial Public Class mFrmSK2551
             ' yyyy/mm/dd into an eight-digit yyyymmdd number, so numeric order matches date order.
             lngFrom年月日 = CLng(Replace(gFrmプリント範囲.txt年月日From.Text, "/", ""))
             lngTo年月日 = CLng(Replace(gFrmプリント範囲.txt年月日To.Text, "/", ""))
-            If gudt項目Data(20).mintFlag = 1 Then
+            If gudt項目Data(C_年月日).mintFlag = 1 Then
                 If lngFrom年月日 = 0 And lngTo年月日 >= 99999999 Then
                     '全年月日
                 Else

@@ -41,7 +41,7 @@ Partial Public Class mFrmSK2551
             End If
             ' Item 16 keeps its initial range as text, with only the To side trimmed. Every other
             ' item needs numeric range columns.
-            If intI = 16 Then
+            If intI = C_品番 Then
                 .mstrInitFrom = strData(13)
                 .mstrInitTo = strData(14).Trim
             Else
@@ -183,7 +183,7 @@ Partial Public Class mFrmSK2551
         With gFrmプリント範囲
             ''部門なしの場合開始フォーカスは店舗自由にする
             If gintIni処理店舗 = 99999 Then
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(C_店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
                     .txt年月日From.Focus()
@@ -432,7 +432,7 @@ Partial Public Class mFrmSK2551
         Dim strTitle As String
 
         '項目名
-        intI = 1
+        intI = C_ヘッダー1
         strItem(1) = gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1
         strItem(2) = gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2
         strItem(3) = gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3
@@ -446,7 +446,7 @@ Partial Public Class mFrmSK2551
 
         strTitle = ""
         '１行目
-        intI = 3
+        intI = C_ヘッダー3
         ' Together with the first group these give ",," so the first two cells stay empty. Each of
         ' the 10 names from header row 1 is then repeated once per cell of its group.
         strTitle = strTitle & "," & ""
@@ -464,10 +464,10 @@ Partial Public Class mFrmSK2551
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strTitle) = True Then
             strTitle = ""
             '2行目
-            intI = 3
+            intI = C_ヘッダー3
             strTitle = strTitle & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 & ","
             strTitle = strTitle & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 & ","
-            intI = 2
+            intI = C_ヘッダー2
             ' Header row 2 supplies names 1 to 4 and 6 to 9. Name 5 is left out, which gives the 8
             ' cells per group.
             For intJ = 1 To 10
