@@ -1,6 +1,6 @@
 Imports SK2551
 
-''' <summary>Job 5: ＣＳＶ through the common save dialog and writer.</summary>
+''' <summary>ＣＳＶ through the common save dialog and writer.</summary>
 Public Class CsvTests
 
     Private Shared ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")

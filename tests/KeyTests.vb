@@ -1,6 +1,6 @@
 Imports SK2551
 
-''' <summary>Jobs 6 to 9: the range dialog's keys 設定, 中止, 終了 and 担当者.</summary>
+''' <summary>The range dialog's keys 設定, 中止, 終了 and 担当者.</summary>
 Public Class KeyTests
 
     ''' <summary>Answers the password dialog with a number.</summary>

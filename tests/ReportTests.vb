@@ -1,6 +1,6 @@
 Imports SK2551
 
-''' <summary>Jobs 2 to 4: preview, immediate print and PDF of RptSK2551_Out through mFrmRptPrint.</summary>
+''' <summary>Preview, immediate print and PDF of RptSK2551_Out through mFrmRptPrint.</summary>
 Public Class ReportTests
 
     Private Shared ReadOnly LogFile As String = Path.Combine(ProgramHost.LogFolder, Format(Now, "yyyyMMdd") & ".log")

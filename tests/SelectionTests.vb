@@ -1,6 +1,6 @@
 Imports SK2551
 
-''' <summary>Jobs 10 to 12: free selection, entry checks and the command line.</summary>
+''' <summary>Free selection, entry checks and the command line.</summary>
 Public Class SelectionTests
 
     ''' <summary>The free-selection list that follows an item's label on the dialog.</summary>

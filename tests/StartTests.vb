@@ -1,6 +1,6 @@
 Imports SK2551
 
-''' <summary>Job 1: the program starts to the range dialog.</summary>
+''' <summary>The program starts to the range dialog.</summary>
 Public Class StartTests
 
     <Fact>
