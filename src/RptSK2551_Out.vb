@@ -684,7 +684,7 @@ Public Class RptSK2551_Out
     ''' Each call sets the four code/name fields and the 90 cells of labelData across the ten column
     ''' groups.
     ''' </summary>
-    Private Sub RptSK2551_Out2_FetchData(ByVal sender As Object, ByVal eArgs As FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK2551_Out_FetchData(ByVal sender As Object, ByVal eArgs As FetchEventArgs) Handles Me.FetchData
         Dim intRow As Integer = 0
         Dim intCol As Integer = 0
         Dim myData As DataRow

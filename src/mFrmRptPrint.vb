@@ -38,7 +38,7 @@ Public Class mFrmRptPrint
         End Select
     End Sub
 
-    Private Sub mFrmRptPrint_get_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim strPrinterNm As String
         Dim rptDocument As RptSK2551_Out
@@ -121,7 +121,7 @@ Public Class mFrmRptPrint
         Call rptDocument.Run()
     End Sub
 
-    Private Sub rptmFrmRptPrint_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub mFrmRptPrint_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim btnExit, btnPrint As DataDynamics.ActiveReports.Toolbar.Button
         ' 表示位置指定
         With Me
@@ -144,7 +144,7 @@ Public Class mFrmRptPrint
                 .ToolTip = "印刷"
                 .ImageIndex = 1
                 .ButtonStyle = DataDynamics.ActiveReports.Toolbar.ButtonStyle.TextAndIcon
-                ' Ids 333 and 444 must match the checks in virPrtViewer_ToolClick.
+                ' Ids 333 and 444 must match the checks in Viewer1_ToolClick.
                 .Id = 333
             End With
             Me.Viewer1.Toolbar.Tools.Insert(20, btnPrint)
@@ -175,7 +175,7 @@ Public Class mFrmRptPrint
     End Sub
 
     ' ありえんことだがプレビュー上のボタンを押す
-    Private Sub virPrtViewer_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) _
+    Private Sub Viewer1_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) _
     Handles Viewer1.ToolClick
         If e.Tool.Id = 333 Then
             Call subPRINT_Go()

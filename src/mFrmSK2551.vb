@@ -281,7 +281,7 @@ Partial Public Class mFrmSK2551
     ''' Wires the dialog events, sets it up, and blocks on the modal dialog. When the dialog
     ''' returns, this form closes, which runs FormClosed and saves the last operator settings.
     ''' </summary>
-    Private Sub FrmSK2551_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmSK2551_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim i As Integer
         ' Mono raises Shown even for a form that Load has already closed.
         If Me.IsDisposed Then Exit Sub
