@@ -299,7 +299,6 @@ Partial Public Class mFrmSK2551
                     End If
             End Select
         End With
-        e = 0
     End Sub
 #End Region
 
@@ -434,7 +433,6 @@ Partial Public Class mFrmSK2551
             gintRank_B = CInt(.txt委託To.Text)
 
         End With
-        Exit Sub
     End Sub
 #End Region
 #Region "たてランク処理"

@@ -607,7 +607,6 @@ Partial Public Class mFrmSK2551
             End If
 
         Next
-        Exit Function
 
     End Function
     Private Function FncCSV_Write(ByVal strData As String) As Boolean
