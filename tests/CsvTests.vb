@@ -5,14 +5,10 @@ Public Class CsvTests
 
     Private Shared ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
 
-    Private Shared Function NewFile(ByVal strExt As String) As String
-        Return Path.Combine(Path.GetTempPath(), "sk2551_" & Guid.NewGuid().ToString("N") & strExt)
-    End Function
-
     <Fact>
     Public Sub CsvHoldsTitleHeadingsAndOneLinePerDepartment()
         ProgramHost.WriteIni(TestStore.Sample().Save())
-        Dim strFile As String = NewFile(".csv")
+        Dim strFile As String = ProgramHost.NewFile(".csv")
         Dim messages As List(Of String) = Nothing
         ProgramHost.Run(
             Sub(dlg)
@@ -40,9 +36,9 @@ Public Class CsvTests
     <Fact>
     Public Sub ExistingNameCancelAndWrongExtensionWriteNothing()
         ProgramHost.WriteIni(TestStore.Sample().Save())
-        Dim strExisting As String = NewFile(".csv")
+        Dim strExisting As String = ProgramHost.NewFile(".csv")
         File.WriteAllText(strExisting, "keep")
-        Dim strWrong As String = NewFile(".txt")
+        Dim strWrong As String = ProgramHost.NewFile(".txt")
         Dim messages As List(Of String) = Nothing
         ProgramHost.Run(
             Sub(dlg)

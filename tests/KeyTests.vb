@@ -58,7 +58,7 @@ Public Class KeyTests
                 ProgramHost.PressKey(dlg, Keys.F1 Or Keys.Shift)
                 Assert.Contains("00077", ProgramHost.ShownTexts(dlg.CntHP))
                 TestStore.EnterSamplePeriods(dlg)
-                ProgramHost.WhenSaveDialog(Path.Combine(Path.GetTempPath(), "sk2551_" & Guid.NewGuid().ToString("N") & ".pdf"))
+                ProgramHost.WhenSaveDialog(ProgramHost.NewFile(".pdf"))
                 ProgramHost.PressKey(dlg, Keys.F7)
             End Sub)
         Dim ini As clsCommDB.Xml初期設定Data = ProgramHost.ReadIni()

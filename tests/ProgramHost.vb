@@ -163,6 +163,11 @@ Friend Class ProgramHost
         Return seen
     End Function
 
+    ''' <summary>A new file name in the temporary folder with the given extension.</summary>
+    Public Shared Function NewFile(ByVal strExt As String) As String
+        Return Path.Combine(Path.GetTempPath(), "sk2551_" & Guid.NewGuid().ToString("N") & strExt)
+    End Function
+
     ''' <summary>Every control below a form, depth first.</summary>
     Public Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         For Each ctl As Control In parent.Controls

@@ -74,7 +74,7 @@ Public Class ReportTests
     <Fact>
     Public Sub PdfIsWrittenToTheChosenFile()
         ProgramHost.WriteIni(TestStore.Sample().Save())
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "sk2551_" & Guid.NewGuid().ToString("N") & ".pdf")
+        Dim strFile As String = ProgramHost.NewFile(".pdf")
         ProgramHost.Run(
             Sub(dlg)
                 TestStore.EnterSamplePeriods(dlg)
